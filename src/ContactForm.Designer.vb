@@ -534,7 +534,7 @@ Partial Class ContactForm
         Me.txtAnimal3.Name = "txtAnimal3"
         Me.txtAnimal3.Size = New System.Drawing.Size(120, 20)
         Me.txtAnimal3.TabIndex = 18
-        Me.txtAnimal3.Tag = "Animal3Text"
+        Me.txtAnimal3.Tag = "Animal3Name"
         '
         'txtAnimal2
         '
@@ -542,7 +542,7 @@ Partial Class ContactForm
         Me.txtAnimal2.Name = "txtAnimal2"
         Me.txtAnimal2.Size = New System.Drawing.Size(120, 20)
         Me.txtAnimal2.TabIndex = 15
-        Me.txtAnimal2.Tag = "Animal2Text"
+        Me.txtAnimal2.Tag = "Animal2Name"
         '
         'txtAnimal1
         '
@@ -550,7 +550,7 @@ Partial Class ContactForm
         Me.txtAnimal1.Name = "txtAnimal1"
         Me.txtAnimal1.Size = New System.Drawing.Size(120, 20)
         Me.txtAnimal1.TabIndex = 12
-        Me.txtAnimal1.Tag = "Animal1Text"
+        Me.txtAnimal1.Tag = "Animal1Name"
         '
         'ntbWeight3
         '

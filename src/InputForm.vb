@@ -343,3 +343,23 @@ Public Class FormColumnInfo
     End Sub
 
 End Class
+
+' The members start at 1: a FormColumnInfo field that was never set holds 0, which is none of them.
+Public Enum FormulaActionEnum
+    Compute = 1
+    Validate
+End Enum
+
+Public Enum ConstraintCheckEnum
+    EqualTo = 1
+    GreaterEqual
+    GreaterThan
+    LessEqual
+    LessThan
+    NotEqual
+End Enum
+
+Public Enum ConstraintActionEnum
+    Disable = 1
+    Enable
+End Enum

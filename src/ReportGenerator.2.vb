@@ -797,6 +797,7 @@ Partial Public Module ReportGenerator
             _data.Add("Exports Milk K lbs acre", MissingFloat)
 
             _data.Add("total milk lbs", MissingFloat)
+            _data.Add("milk protein", MissingFloat)
         End If
 
         'N12 N13 N14 -- Animal exports

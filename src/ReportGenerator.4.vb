@@ -404,7 +404,7 @@ Partial Public Module ReportGenerator
 
 
             Dim animalExports As Dictionary(Of Integer, String)
-            animalExports = GetAnimalsListFromXML("Import")
+            animalExports = GetAnimalsListFromXML("Export")
             rawRows = New StringBuilder
             Dim pos, weight As Integer
             For Each animal As DataRow In ds.Tables("AnimalExports").Rows

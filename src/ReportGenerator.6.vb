@@ -7,11 +7,6 @@ Partial Public Module ReportGenerator
 
 #Region " Private Fields "
 
-    ''' <summary>
-    ''' Missing-value threshold: a stored -99999 fails the greater-than test and is left empty,
-    ''' while any value above -99998 is written.
-    ''' </summary>
-    Private Const MissingFloatCheckValue As Single = -99998.0F
 
 #End Region
 
