@@ -51,7 +51,7 @@ Partial Class DataForm
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.dgv.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.dgv.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.dgv.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnKeystroke
         Me.dgv.Location = New System.Drawing.Point(12, 116)
         Me.dgv.MultiSelect = False
         Me.dgv.Name = "dgv"

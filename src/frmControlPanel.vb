@@ -167,7 +167,12 @@ Public Class frmControlPanel
     Private Sub SaveOpenSteps()
         If IsOpen(_ContactForm) Then _ContactForm.SaveDataToTable()
         For Each f As DataForm In _DataForms
-            If IsOpen(f) Then f.SaveDataToTable()
+            If IsOpen(f) Then
+                ' Mono raises no RowValidating, where the grid computes its formula columns on
+                ' leaving a row; a silent check of a changed grid computes them before the save.
+                If f.IsDirty Then f.ValidateData(String.Empty)
+                f.SaveDataToTable()
+            End If
         Next
     End Sub
 
@@ -215,9 +220,11 @@ Public Class frmControlPanel
                 AddHandler _ContactForm.BackClicked, AddressOf Step_BackClicked
                 AddHandler _ContactForm.OKClicked, AddressOf Step_OKClicked
                 AddHandler _ContactForm.CancelClicked, AddressOf Step_CancelClicked
+                AddHandler _ContactForm.Load, AddressOf ContactForm_Load
             End If
             _ContactForm.MdiParent = Me.MdiParent
             _ContactForm.Show()
+            KeepMaximizedOnly(_ContactForm)
         ElseIf stepIndex > 0 AndAlso stepIndex <= _DataForms.Length Then
             Dim i As Integer = stepIndex - 1
             If Not IsOpen(_DataForms(i)) Then
@@ -229,9 +236,23 @@ Public Class frmControlPanel
             End If
             _DataForms(i).MdiParent = Me.MdiParent
             _DataForms(i).Show()
+            KeepMaximizedOnly(_DataForms(i))
         Else
             Me.Activate()
         End If
+    End Sub
+
+    ' Mono lays out a maximized child window that is also docked or sized to its contents again
+    ' and again without end; maximized, the step fills the main window all the same.
+    Private Sub KeepMaximizedOnly(ByVal f As Form)
+        f.AutoSize = False
+        f.Dock = DockStyle.None
+    End Sub
+
+    ' Runs after the contact form's own Load. Mono's ErrorProvider throws when it shows an error
+    ' at the blink rate of 0 that the form sets; the error icons blink instead.
+    Private Sub ContactForm_Load(ByVal sender As Object, ByVal e As EventArgs)
+        _ContactForm.ErrorProvider.BlinkRate = 250
     End Sub
 
     Private Function StepIndexOf(ByVal f As Form) As Integer
