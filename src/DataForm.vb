@@ -21,6 +21,7 @@ Public Class DataForm
     Private _Redirected As Boolean = False      'to set focus to error cell
     Private _validatingDataSilent As Boolean = False
     Private _RowHeaderClick As Boolean = False
+    Private _InCellValidating As Boolean = False
     Private oldRowIndex As Integer = -1
     Private oldColIndex As Integer = -1
 
@@ -570,7 +571,15 @@ Public Class DataForm
             Exit Sub
         End If
 
-        e.Cancel = Not ValidateCell(e.ColumnIndex, e.RowIndex, e.FormattedValue)
+        ' Mono's grid, unlike .NET's, validates the cell again when ValidateCell ends the edit
+        ' from inside this handler; that inner call passes.
+        If _InCellValidating Then Exit Sub
+        _InCellValidating = True
+        Try
+            e.Cancel = Not ValidateCell(e.ColumnIndex, e.RowIndex, e.FormattedValue)
+        Finally
+            _InCellValidating = False
+        End Try
 
     End Sub
 

@@ -297,9 +297,11 @@ Public Class frmControlPanel
     Public Function CheckEntries() As String
         Dim messages As String = String.Empty
         Dim msg As String = String.Empty
-        Dim contact As ContactForm = If(IsOpen(_ContactForm), _ContactForm, LoadContactForm())
-        If Not contact.ValidateData(msg) Then messages &= vbCrLf & vbCrLf & contact.Title & ":" & msg
-        If contact IsNot _ContactForm Then contact.Dispose()
+        ' The contact form keeps every message it ever gathered, so a copy loaded from the saved
+        ' entries is checked. Some of its checks report without failing.
+        Using contact As ContactForm = LoadContactForm()
+            If Not contact.ValidateData(msg) OrElse msg.Length > 0 Then messages &= vbCrLf & vbCrLf & contact.Title & ":" & msg
+        End Using
 
         For i As Integer = 0 To _DataForms.Length - 1
             Dim f As DataForm = If(IsOpen(_DataForms(i)), _DataForms(i), LoadDataForm(i, False))

@@ -1,0 +1,135 @@
+Imports LANDADOR
+
+Public Class DataEntryTests
+
+    ' Types into a grid cell as a user does: the cell becomes current, its editor takes the text
+    ' and the edit ends.
+    Private Shared Sub TypeInto(ByVal grid As DataGridView, ByVal column As Integer, ByVal row As Integer, ByVal text As String)
+        grid.CurrentCell = grid(column, row)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+    End Sub
+
+    <Fact>
+    Public Sub ContactEntriesReachTheTableUnderTheKeysTheReportReads()
+        Using main As New frmMain
+            main.Show()
+            Application.DoEvents()
+            main.frmControlPanel.btnContactInformation.PerformClick()
+            Dim contact = OpenForm(Of ContactForm)()
+            contact.txtFarmName.Text = "Hill Top Farm"
+            contact.ntbTotalFarmAcres.Text = "300"
+            contact.ntbCropAcres.Text = "200"
+            contact.txtAnimal1.Text = "Goats"
+            contact.ntbCount1.Text = "12"
+            contact.ntbWeight1.Text = "150"
+            contact.HomeToolStripButton.PerformClick()
+            Application.DoEvents()
+
+            Dim table = main.frmControlPanel._DataSet.Tables("ContactInformation")
+            Dim value = Function(key As String) table.Select("Item='" & key & "'").Single()("Value").ToString
+            Assert.Equal("Hill Top Farm", value("FarmName"))
+            Assert.Equal("Goats", value("Animal1Name"))
+            Assert.Equal("12", value("Animal1Number"))
+            Assert.Equal(Now.Year.ToString, value("BalanceYear"))
+            Assert.True(main.frmControlPanel.HasAnythingChanged)
+            Assert.False(contact.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NextAndPreviousMoveThroughTheStepsInOrder()
+        Using main As New frmMain
+            main.Show()
+            Application.DoEvents()
+            main.frmControlPanel.btnFeedPurchases.PerformClick()
+            Dim feed = OpenForm(Of DataForm)("Feed Purchases")
+            feed.ToolStripButtonNext.PerformClick()
+            Dim fertilizer = OpenForm(Of DataForm)("Fertilizer Purchases")
+            Assert.True(fertilizer.Visible)
+            Assert.False(feed.Visible)
+            fertilizer.ToolStripButtonPrevious.PerformClick()
+            Application.DoEvents()
+            Assert.True(feed.Visible)
+            Assert.False(fertilizer.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFeedRowTypedIntoTheGridGetsItsTotalAndNutrientsFromTheFormulas()
+        Using main As New frmMain
+            main.Show()
+            Application.DoEvents()
+            Dim panel = main.frmControlPanel
+            panel.btnFeedPurchases.PerformClick()
+            Dim feed = OpenForm(Of DataForm)("Feed Purchases")
+            Dim values() As String = {"Corn grain", "100", "88", "9.0", "0.30", "0.40", "Grain", "0", "0", "0"}
+            For i As Integer = 0 To values.Length - 1
+                If i <> 6 Then TypeInto(feed.dgv, i, 0, values(i))
+            Next
+            feed.ToolStripButtonNext.PerformClick()
+            Application.DoEvents()
+
+            Dim row = panel._DataSet.Tables("FeedPurchases").Rows(0)
+            Assert.Equal("100.00", row("Total"))
+            Assert.Equal("1.2672", row("N"))   ' 100 t x 88 % DM x 9 % CP / 6.25
+            Assert.Equal("0.2640", row("P"))
+            Assert.Equal("0.3520", row("K"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EnteringDryDisablesTheDryMatterCellAndAsFedLeavesItOpen()
+        Using panel = NewPanel()
+            Dim crops = panel._DataSet.Tables("FarmCropProduction")
+            AddRow(crops, "Corn silage", "0", "100", "True", "8.0", "0.23", "1.10", "Forage", "Dry", "7.00", "35.0", "0", "0")
+            AddRow(crops, "Haylage", "60", "50", "True", "17.0", "0.26", "2.20", "Forage", "As Fed", "9.00", "40.0", "0", "0")
+            panel.ShowStep(1)
+            Dim grid = OpenForm(Of DataForm)("Farm Crop Production").dgv
+            Assert.True(grid(10, 0).ReadOnly)
+            Assert.Equal(String.Empty, grid(10, 0).Value)
+            Assert.False(grid(10, 1).ReadOnly)
+            Assert.Equal("40.0", grid(10, 1).Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AComputedCellLeftEmptyFailsTheCheckWithItsMessage()
+        Using panel = NewPanel()
+            panel.ShowStep(6)
+            Dim milk = OpenForm(Of DataForm)("Milk Sold")
+            Dim messages As String = Nothing
+            Assert.False(milk.ValidateData(messages))
+            Assert.Contains("Column 4 (N) requires data to be entered in other columns", messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheChecksPassTheSampleFarmAndReportAFailedValidationFormula()
+        Using panel = NewPanel()
+            FillSampleFarm(panel._DataSet)
+            Assert.Equal(String.Empty, panel.CheckEntries())
+
+            panel._DataSet.Tables("FeedPurchases").Rows(0)("End Inventory (wet tons)") = "200"
+            Dim messages As String = panel.CheckEntries()
+            Assert.StartsWith(vbCrLf & vbCrLf & "Feed Purchases:", messages)
+            Assert.Contains("has failed validation. The end inventory can not be more than the tons bought plus the beginning inventory.", messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheContactChecksGatherTheirMessagesSilently()
+        Using panel = NewPanel()
+            FillSampleFarm(panel._DataSet)
+            Dim contact = panel._DataSet.Tables("ContactInformation")
+            contact.Select("Item='FarmName'")(0)("Value") = "Hill/Top"
+            Assert.StartsWith(vbCrLf & vbCrLf & "Contact Information:" & vbCrLf & "- The farm name is used to store data and it contains an illegal file name character.", panel.CheckEntries())
+
+            contact.Select("Item='FarmName'")(0)("Value") = "Hill Top"
+            contact.Select("Item='BalanceYear'")(0)("Value") = "2003"
+            Assert.StartsWith(vbCrLf & vbCrLf & "Contact Information:" & vbCrLf & "- Balance year must be between 2004 and 2040.", panel.CheckEntries())
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,69 @@
+Imports System.Text.RegularExpressions
+Imports LANDADOR
+
+Public Class ReportTests
+
+    Private Shared Function Report(ByVal dataFile As String, ByVal suffix As String) As String
+        Return File.ReadAllText(Path.ChangeExtension(dataFile, Nothing) & suffix)
+    End Function
+
+    <Fact>
+    Public Sub TheReportsShowTheEnteredFarm()
+        Dim dataFile As String = TempDataFile("hilltop.mnba")
+        Using panel = NewPanel()
+            FillSampleFarm(panel._DataSet)
+            panel.SaveDataFile(dataFile)
+            Using reports = panel.MakeReports()
+                Assert.NotNull(reports)
+            End Using
+
+            ' Imports N: feed 10.0 + fertilizer 1.0 + 10 heifers x 1000 lbs x 2.5 % / 2000 = 0.125
+            ' + bedding 0.1 = 11.225 t. Exports N: milk 4.8589 + 20 cull cows x 1400 lbs x 2.4 % / 2000
+            ' = 0.336 + crops 0.5 + manure 0.2 = 5.8949 t. Balance 5.3301 t.
+            Dim balance As String = Report(dataFile, "_BR.htm")
+            Assert.Contains("<tr><td>Feed purchases</td><td>10.00</td>", balance)
+            Assert.Contains("<tr><td>Total imports</td><td>11.23</td>", balance)
+            Assert.Contains("<tr><td>Balance (imports minus exports)</td><td>5.33</td>", balance)
+
+            Dim entered As String = Report(dataFile, "_DataEntry.htm")
+            Assert.Contains("Hill Top Farm", entered)
+            Assert.Contains("<td>Corn grain</td>", entered)
+            Assert.Contains("<td>Heifer</td>", entered)
+            Assert.Contains("<td>Cull Cow</td>", entered)
+            For Each suffix As String In {"_BR.htm", "_DataEntry.htm", "_DoN.htm", "_ItemizedPC.htm", "_ItemizedLbs.htm"}
+                Assert.DoesNotMatch("_[A-Z][A-Za-z]", Report(dataFile, suffix))
+            Next
+            Assert.Contains("<td>Corn grain</td>", Report(dataFile, "_ItemizedPC.htm"))
+            Assert.Contains("<td>Urea</td>", Report(dataFile, "_ItemizedLbs.htm"))
+
+            Dim access = panel._DataSet.Tables("Access")
+            Assert.Equal(1, access.Rows.Count)
+            Assert.Equal("Hill Top Farm", access.Rows(0)("Farm Name"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFarmWithoutCropAcresGetsNoItemizedPoundsReport()
+        Dim dataFile As String = TempDataFile("nocrops.mnba")
+        Using panel = NewPanel()
+            FillSampleFarm(panel._DataSet, cropAcres:="0")
+            panel.SaveDataFile(dataFile)
+            panel.MakeReports().Dispose()
+        End Using
+        Assert.True(File.Exists(Path.ChangeExtension(dataFile, Nothing) & "_ItemizedPC.htm"))
+        Assert.False(File.Exists(Path.ChangeExtension(dataFile, Nothing) & "_ItemizedLbs.htm"))
+    End Sub
+
+    <Fact>
+    Public Sub AHerdWithoutAMilkRowStillGetsItsEnteredDataReport()
+        Dim dataFile As String = TempDataFile("nomilk.mnba")
+        Using panel = NewPanel()
+            FillSampleFarm(panel._DataSet)
+            panel._DataSet.Tables("MilkSold").Rows.Clear()
+            panel.SaveDataFile(dataFile)
+            panel.MakeReports().Dispose()
+        End Using
+        Assert.Contains("<td>Cull Cow</td>", Report(dataFile, "_DataEntry.htm"))
+    End Sub
+
+End Class
