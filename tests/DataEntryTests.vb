@@ -13,9 +13,7 @@ Public Class DataEntryTests
 
     <Fact>
     Public Sub ContactEntriesReachTheTableUnderTheKeysTheReportReads()
-        Using main As New frmMain
-            main.Show()
-            Application.DoEvents()
+        Using main As frmMain = ShowMain()
             main.frmControlPanel.btnContactInformation.PerformClick()
             Dim contact = OpenForm(Of ContactForm)()
             contact.txtFarmName.Text = "Hill Top Farm"
@@ -40,9 +38,7 @@ Public Class DataEntryTests
 
     <Fact>
     Public Sub NextAndPreviousMoveThroughTheStepsInOrder()
-        Using main As New frmMain
-            main.Show()
-            Application.DoEvents()
+        Using main As frmMain = ShowMain()
             main.frmControlPanel.btnFeedPurchases.PerformClick()
             Dim feed = OpenForm(Of DataForm)("Feed Purchases")
             feed.ToolStripButtonNext.PerformClick()
@@ -58,9 +54,7 @@ Public Class DataEntryTests
 
     <Fact>
     Public Sub AFeedRowTypedIntoTheGridGetsItsTotalAndNutrientsFromTheFormulas()
-        Using main As New frmMain
-            main.Show()
-            Application.DoEvents()
+        Using main As frmMain = ShowMain()
             Dim panel = main.frmControlPanel
             panel.btnFeedPurchases.PerformClick()
             Dim feed = OpenForm(Of DataForm)("Feed Purchases")

@@ -4,9 +4,7 @@ Public Class InstructionsAndImportTests
 
     <Fact>
     Public Sub TheInstructionsButtonShowsTheShippedInstructions()
-        Using main As New frmMain
-            main.Show()
-            Application.DoEvents()
+        Using main As frmMain = ShowMain()
             main.frmControlPanel.btnInstructions.PerformClick()
             Dim instructions = OpenForm(Of InstructionsForm)()
             Assert.Same(main, instructions.MdiParent)

@@ -4,10 +4,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub ShowingTheMainWindowOpensTheControlPanelInsideIt()
-        InstallRunFiles()
-        Using main As New frmMain
-            main.Show()
-            Application.DoEvents()
+        Using main As frmMain = ShowMain()
             Assert.Equal("Nutrient Management Spear Program Nutrient Mass Balance Calculator", main.Text)
             Assert.NotNull(main.frmControlPanel)
             Assert.Same(main, main.frmControlPanel.MdiParent)

@@ -25,6 +25,15 @@ Friend Module TestSetup
         Return New LANDADOR.frmControlPanel
     End Function
 
+    ' The main window as the program starts it: shown, with its control panel inside.
+    Friend Function ShowMain() As LANDADOR.frmMain
+        InstallRunFiles()
+        Dim main As New LANDADOR.frmMain
+        main.Show()
+        Application.DoEvents()
+        Return main
+    End Function
+
     Friend Function TempDataFile(ByVal name As String) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "landador-tests", Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
