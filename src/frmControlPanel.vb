@@ -190,7 +190,15 @@ Public Class frmControlPanel
         Return f
     End Function
 
-    Private Function LoadDataForm(ByVal i As Integer, ByVal showIt As Boolean) As DataForm
+    ' The milking cows of the open contact form, or of a copy loaded from the saved entries.
+    Private Function MilkingCows() As Integer
+        If IsOpen(_ContactForm) Then Return _ContactForm.MilkingCows
+        Using contact As ContactForm = LoadContactForm()
+            Return contact.MilkingCows
+        End Using
+    End Function
+
+    Private Function LoadDataForm(ByVal i As Integer, ByVal showIt As Boolean, ByVal matureCows As Integer) As DataForm
         Dim def As InputForm = _Definitions(i)
         Dim listPath As String = Nothing
         If _ReferenceLists(i) IsNot Nothing Then listPath = Application.StartupPath & "\" & _ReferenceLists(i)
@@ -200,9 +208,7 @@ Public Class frmControlPanel
         f.Instructions = def.Instructions
         ' The reports read the first milk row only.
         f.AllowAdd = def.DataTableName <> "MilkSold"
-        Dim contact As ContactForm = If(IsOpen(_ContactForm), _ContactForm, LoadContactForm())
-        f.MatureCows = contact.MilkingCows
-        If contact IsNot _ContactForm Then contact.Dispose()
+        f.MatureCows = matureCows
         f.ShowListbox = listPath IsNot Nothing
         f.LoadDataOnForm(showIt)
         Return f
@@ -228,7 +234,7 @@ Public Class frmControlPanel
         ElseIf stepIndex > 0 AndAlso stepIndex <= _DataForms.Length Then
             Dim i As Integer = stepIndex - 1
             If Not IsOpen(_DataForms(i)) Then
-                _DataForms(i) = LoadDataForm(i, True)
+                _DataForms(i) = LoadDataForm(i, True, MilkingCows())
                 AddHandler _DataForms(i).NextClicked, AddressOf Step_NextClicked
                 AddHandler _DataForms(i).BackClicked, AddressOf Step_BackClicked
                 AddHandler _DataForms(i).OKClicked, AddressOf Step_OKClicked
@@ -301,14 +307,14 @@ Public Class frmControlPanel
         ' entries is checked. Some of its checks report without failing.
         Using contact As ContactForm = LoadContactForm()
             If Not contact.ValidateData(msg) OrElse msg.Length > 0 Then messages &= vbCrLf & vbCrLf & contact.Title & ":" & msg
-        End Using
 
-        For i As Integer = 0 To _DataForms.Length - 1
-            Dim f As DataForm = If(IsOpen(_DataForms(i)), _DataForms(i), LoadDataForm(i, False))
-            msg = String.Empty
-            If Not f.ValidateData(msg) Then messages &= vbCrLf & vbCrLf & f.FormTitle & ":" & msg
-            If f IsNot _DataForms(i) Then f.Dispose()
-        Next
+            For i As Integer = 0 To _DataForms.Length - 1
+                Dim f As DataForm = If(IsOpen(_DataForms(i)), _DataForms(i), LoadDataForm(i, False, contact.MilkingCows))
+                msg = String.Empty
+                If Not f.ValidateData(msg) Then messages &= vbCrLf & vbCrLf & f.FormTitle & ":" & msg
+                If f IsNot _DataForms(i) Then f.Dispose()
+            Next
+        End Using
         Return messages
     End Function
 
