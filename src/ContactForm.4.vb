@@ -759,11 +759,11 @@ Partial Public Class ContactForm
         llEmail.Text = txtEmail.Text
 
         'add link to alert user of a clickable link
-        Dim link As New LinkLabel.Link
+        ' Mono throws when Length is set on a link made without a start and length.
+        Dim link As New LinkLabel.Link(0, txtEmail.Text.Length)
         link.Description = txtEmail.Text
         ' The link starts at index 0 and covers the whole label text. An empty e-mail gives a link
         ' of length 0.
-        link.Length = txtEmail.Text.Length
 
         llEmail.Links.Add(link)
     End Sub

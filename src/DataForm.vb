@@ -468,14 +468,15 @@ Public Class DataForm
 
         End If
 
-        ' Read-only cells are skipped by sending Tab, or Shift+Tab on the last column, so the user
-        ' lands on an editable cell.
+        ' Read-only cells are skipped by sending Tab, so the user lands on an editable cell: past
+        ' the last entry cell on the next row, or out of the grid after the last row.
         If obj.ReadOnly Then
-            If e.ColumnIndex <> dgv.ColumnCount - 1 Then
+            If e.ColumnIndex < dgv.ColumnCount - 1 OrElse e.RowIndex < dgv.RowCount - 1 Then
                 SendKeys.Send("{tab}")
                 dgv.BeginEdit(True)
             Else
-                SendKeys.Send("+{tab}")
+                ' Mono's grid keeps Tab on its last cell instead of passing the focus on.
+                SelectNextControl(dgv, True, True, True, True)
             End If
         End If
 
@@ -1009,7 +1010,8 @@ Public Class DataForm
     ''' <history> 05 Jan 2011
     ''' </history>
 
-    Private Sub dgv_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgv.CurrentCellDirtyStateChanged
+    ' Mono's grid raises no CurrentCellDirtyStateChanged; it raises CellValueChanged.
+    Private Sub dgv_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgv.CurrentCellDirtyStateChanged, dgv.CellValueChanged
         _IsDirty = True
 
     End Sub
@@ -1094,6 +1096,15 @@ Public Class DataForm
             dgv.EditingControl.Visible = False
         End If
         _RowHeaderClick = False
+    End Sub
+
+    ' Mono's grid raises no RowHeaderMouseClick and leaves the clicked row as it was; the header
+    ' click comes as a MouseClick on a row header.
+    Private Sub dgv_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles dgv.MouseClick
+        Dim hit As DataGridView.HitTestInfo = dgv.HitTest(e.X, e.Y)
+        If hit.Type <> DataGridViewHitTestType.RowHeader Then Exit Sub
+        dgv.CurrentCell = dgv(0, hit.RowIndex)
+        dgv_RowHeaderMouseClick(sender, New DataGridViewCellMouseEventArgs(-1, hit.RowIndex, e.X, e.Y, e))
     End Sub
 
     Private Sub dgv_RowValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgv.RowValidating

@@ -126,4 +126,86 @@ Public Class DataEntryTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AnEMailAddressIsShownAsALinkAndOpensAgainFromTheSavedFile()
+        Dim dataFile As String = TempDataFile("mail.mnba")
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            panel.btnContactInformation.PerformClick()
+            Dim contact = OpenForm(Of ContactForm)()
+            contact.txtFarmName.Text = "Maple Ridge"
+            contact.ntbTotalFarmAcres.Text = "300"
+            contact.ntbCropAcres.Text = "200"
+            contact.txtEmail.Text = "jo@mapleridge.com"
+            contact.HomeToolStripButton.PerformClick()
+            Assert.Equal("jo@mapleridge.com", contact.llEmail.Text)
+
+            panel.SaveDataFile(dataFile)
+            panel.OpenDataFile(dataFile)
+            panel.btnContactInformation.PerformClick()
+            Assert.Equal("jo@mapleridge.com", OpenForm(Of ContactForm)().llEmail.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnEditedMilkRowReachesTheTableWithItsNutrients()
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            panel.btnMilkSold.PerformClick()
+            Dim milk = OpenForm(Of DataForm)("Milk Sold")
+            TypeInto(milk.dgv, 0, 0, "2400000")
+            TypeInto(milk.dgv, 1, 0, "3.9")
+            TypeInto(milk.dgv, 2, 0, "3.2")
+            milk.ToolStripButtonHome.PerformClick()
+
+            Dim row = panel._DataSet.Tables("MilkSold").Rows(0)
+            Assert.Equal("6.0188", row("N"))   ' 2,400,000 lbs x 3.2 % protein / 6.38 / 2000
+            Assert.Equal("1.2000", row("P"))
+            Assert.Equal("1.8000", row("K"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TabPastTheLastEntryCellSettlesOnACell()
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            AddRow(panel._DataSet.Tables("FertilizerPurchases"), "Urea", "2.17", "46", "0", "0", "1.0", "0", "0")
+            panel.btnFertilizerPurchases.PerformClick()
+            Dim grid = OpenForm(Of DataForm)("Fertilizer Purchases").dgv
+            GiveKeyboardTo(main)
+            grid.Focus()
+            grid.CurrentCell = grid(4, 0)
+            SendKeys.Send("{tab}")
+            Pump(1000)
+            Dim enters As Integer
+            AddHandler grid.CellEnter, Sub() enters += 1
+            Pump(1000)
+            Assert.Equal(0, enters)
+            Assert.Equal(1, grid.CurrentCell.RowIndex)   ' the first cell of the new row
+            Assert.Equal(0, grid.CurrentCell.ColumnIndex)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARowHeaderClickLetsDeleteRemoveThatRow()
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            Dim crops = panel._DataSet.Tables("FarmCropProduction")
+            For Each crop As String In {"Corn silage", "Alfalfa hay", "Grass hay"}
+                AddRow(crops, crop, "0", "10", "False", "8.0", "0.23", "1.10", "Forage", "Dry", "7.00", Nothing, "0", "0")
+            Next
+            panel.btnFarmCropProduction.PerformClick()
+            Dim step1 = OpenForm(Of DataForm)("Farm Crop Production")
+            Dim header = step1.dgv.GetCellDisplayRectangle(-1, 1, False)
+            Dim click As New MouseEventArgs(MouseButtons.Left, 1, header.X + 5, header.Y + 5, 0)
+            GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(step1.dgv, {click})
+            Assert.True(step1.ToolStripButtonDeleteRow.Enabled)
+
+            AnswerMessageBox("Delete row?", DialogResult.Yes)
+            step1.ToolStripButtonDeleteRow.PerformClick()
+            step1.ToolStripButtonNext.PerformClick()
+            Assert.Equal({"Corn silage", "Grass hay"}, crops.Rows.Cast(Of DataRow).Select(Function(r) r("Crop").ToString))
+        End Using
+    End Sub
+
 End Class

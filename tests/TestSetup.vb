@@ -34,6 +34,59 @@ Friend Module TestSetup
         Return main
     End Function
 
+    ' Answers the next message box with this title as the user would, from inside its own loop.
+    Friend Sub AnswerMessageBox(ByVal title As String, ByVal answer As DialogResult)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = title)
+                                   If box Is Nothing Then Return
+                                   timer.Dispose()
+                                   box.DialogResult = answer
+                               End Sub
+        timer.Start()
+    End Sub
+
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Function XSetInputFocus(ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Function XCloseDisplay(ByVal display As IntPtr) As Integer
+    End Function
+
+    ' Gives the window the keyboard, as a click on it does under a window manager: Mono's SendKeys,
+    ' which the grid uses, sends its keys to the window that has it.
+    Friend Sub GiveKeyboardTo(ByVal f As Form)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(display, f.Handle, 1, IntPtr.Zero)
+        XCloseDisplay(display)
+        Application.DoEvents()
+    End Sub
+
+    ' Runs the message loop for the given time, as the program does while the user looks on. A
+    ' loop that never comes back fails the test a few seconds later instead of stalling the run.
+    Friend Sub Pump(ByVal milliseconds As Integer)
+        Dim uiThread As Threading.Thread = Threading.Thread.CurrentThread
+        Dim until As Date = Now.AddMilliseconds(milliseconds)
+        ' Mono hands an exception in a window's code to a dialog unless the program takes it.
+        Dim rethrow As Threading.ThreadExceptionEventHandler = Sub(sender, e) Throw e.Exception
+        AddHandler Application.ThreadException, rethrow
+        Try
+            Using watchdog As New Threading.Timer(Sub() uiThread.Abort(), Nothing, milliseconds + 5000, Threading.Timeout.Infinite)
+                Do While Now < until
+                    Application.DoEvents()
+                Loop
+            End Using
+        Catch ex As Threading.ThreadAbortException
+            Threading.Thread.ResetAbort()
+            Throw New TimeoutException("The program did not come back to its message loop.")
+        Finally
+            RemoveHandler Application.ThreadException, rethrow
+        End Try
+    End Sub
+
     Friend Function TempDataFile(ByVal name As String) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "landador-tests", Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
