@@ -376,6 +376,10 @@ Public Class frmControlPanel
 #Region "Menu"
 
     Private Sub frmControlPanel_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        ' The main window maximizes the panel when an active maximized child closes; docked as
+        ' well, it would lay itself out without end on Mono. Maximized, it fills the window.
+        KeepMaximizedOnly(Me)
+        WindowState = FormWindowState.Maximized
         If Not String.IsNullOrEmpty(_BatchFile) Then
             OpenDataFile(_BatchFile)
             _BatchOperation = True
@@ -417,8 +421,9 @@ Public Class frmControlPanel
 
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExitToolStripMenuItem.Click
         If _BatchOperation Then
-            SaveDataFile(_DataFile)
+            ' The reports fill the Access row, which the saved file keeps.
             If Not GenerateReports(False) Then Exit Sub
+            SaveDataFile(_DataFile)
             CloseSteps()
         End If
         Me.MdiParent.Close()

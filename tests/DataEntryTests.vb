@@ -53,6 +53,23 @@ Public Class DataEntryTests
     End Sub
 
     <Fact>
+    Public Sub CancelReturnsToAPanelThatSettles()
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            panel.btnFeedPurchases.PerformClick()
+            Dim feed = OpenForm(Of DataForm)("Feed Purchases")
+            AnswerMessageBox("Cancel Action", DialogResult.Yes)
+            feed.ToolStripButtonCancel.PerformClick()
+            Pump(1000)
+            Dim layouts As Integer
+            AddHandler panel.Layout, Sub() layouts += 1
+            Pump(1000)
+            Assert.True(feed.IsDisposed)
+            Assert.Equal(0, layouts)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AFeedRowTypedIntoTheGridGetsItsTotalAndNutrientsFromTheFormulas()
         Using main As frmMain = ShowMain()
             Dim panel = main.frmControlPanel

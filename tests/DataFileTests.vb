@@ -87,6 +87,7 @@ Public Class DataFileTests
         Dim reread As New DataSet
         reread.ReadXml(dataFile)
         Assert.Equal(2, reread.Tables("FertilizerPurchases").Rows.Count)
+        Assert.Equal("Hill Top Farm", reread.Tables("Access").Rows(0)("Farm Name"))
         Assert.True(File.Exists(Path.ChangeExtension(dataFile, Nothing) & "_BR.htm"))
     End Sub
 
