@@ -815,6 +815,17 @@ Partial Public Class ContactForm
     End Sub
 
 
+    ' Mono moves a group box's child that is anchored to no side up at each of the group's
+    ' layouts; anchored to the top left, it stays where the designer puts it, scaled with the form.
+    Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+        MyBase.OnControlAdded(e)
+        If TypeOf e.Control Is GroupBox Then
+            For Each ctl As Control In e.Control.Controls
+                ctl.Anchor = AnchorStyles.Top Or AnchorStyles.Left
+            Next
+        End If
+    End Sub
+
     Private Sub ContactForm_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ' The cross-field checks are switched off after the form appears, so moving between empty
         ' fields does not start the count, weight and acre prompts. Some other code has to set the

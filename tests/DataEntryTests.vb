@@ -225,4 +225,25 @@ Public Class DataEntryTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheContactFieldsStayInsideTheirGroupsAfterAVisit()
+        Using main As frmMain = ShowMain()
+            main.frmControlPanel.btnContactInformation.PerformClick()
+            Dim contact = OpenForm(Of ContactForm)()
+            contact.txtFarmName.Text = "Hill Farm"
+            contact.ntbTotalFarmAcres.Text = "300"
+            contact.ntbCropAcres.Text = "200"
+            contact.HomeToolStripButton.PerformClick()
+            main.frmControlPanel.btnContactInformation.PerformClick()
+            Pump(500)
+            ' The designer sets the animal column headings beside the group's title, not below it.
+            For Each box As GroupBox In contact.Controls.OfType(Of GroupBox)()
+                Dim title As New Drawing.Rectangle(0, 0, TextRenderer.MeasureText(box.Text, box.Font).Width + 10, box.DisplayRectangle.Top)
+                For Each c As Control In box.Controls
+                    Assert.True(box.ClientRectangle.Contains(c.Bounds) AndAlso Not title.IntersectsWith(c.Bounds), box.Text & ": " & c.Name & " at " & c.Bounds.ToString)
+                Next
+            Next
+        End Using
+    End Sub
+
 End Class
