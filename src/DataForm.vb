@@ -22,6 +22,7 @@ Public Class DataForm
     Private _validatingDataSilent As Boolean = False
     Private _RowHeaderClick As Boolean = False
     Private _InCellValidating As Boolean = False
+    Private _OverrideDeclined As Boolean = False
     Private oldRowIndex As Integer = -1
     Private oldColIndex As Integer = -1
 
@@ -231,7 +232,7 @@ Public Class DataForm
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonHome.Click
-        If Not Me.ValidateChildren Then
+        If Not Me.ValidateChildren OrElse Not CheckBeforeLeaving() Then
             Exit Sub
         End If
 
@@ -242,7 +243,7 @@ Public Class DataForm
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonNext.Click
-        If Not Me.ValidateChildren Then
+        If Not Me.ValidateChildren OrElse Not CheckBeforeLeaving() Then
             Exit Sub
         End If
 
@@ -252,7 +253,7 @@ Public Class DataForm
     End Sub
 
     Private Sub btnPrevious_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonPrevious.Click
-        If Not Me.ValidateChildren Then
+        If Not Me.ValidateChildren OrElse Not CheckBeforeLeaving() Then
             Exit Sub
         End If
 
@@ -260,6 +261,13 @@ Public Class DataForm
         Me.Hide()
         RaiseEvent BackClicked(Me, _IsDirty)
     End Sub
+
+    ' Mono's grid raises no RowValidating, where a row is checked and its formula columns are
+    ' computed as it is left: a changed grid is checked as the step is left, and a No to one of
+    ' its override questions keeps the step, with that cell current.
+    Private Function CheckBeforeLeaving() As Boolean
+        Return Not _IsDirty OrElse ValidateData(String.Empty) OrElse Not _OverrideDeclined
+    End Function
 
     Private Sub btnDeleteRow_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonDeleteRow.Click
 
@@ -377,6 +385,10 @@ Public Class DataForm
 
         ' The new row is added as a copy of row 0, so row 0 must exist.
         RowIndex = dgv.Rows.AddCopy(0)
+        ' Mono's copy keeps row 0's values; .NET's starts empty.
+        For Each cell As DataGridViewCell In dgv.Rows(RowIndex).Cells
+            cell.Value = Nothing
+        Next
 
         rowNew = dgv.Rows(RowIndex)
         'load data in dictionary in row
@@ -633,6 +645,7 @@ Public Class DataForm
                     AddErrorMessage(msg)
 
                 End If
+                _OverrideDeclined = True
                 dgv.CurrentCell = cell
                 Return False
             End If
@@ -715,6 +728,7 @@ Public Class DataForm
                     Else
                         AddErrorMessage(sMessage)
                     End If
+                    _OverrideDeclined = True
                     dgv.CurrentCell = cell
                     Return False
                 End If
@@ -1162,7 +1176,7 @@ Public Class DataForm
         If dgv.RowCount > 0 Then
             For Each rowData In dgv.Rows
                 ' The new-row placeholder is always last, so reaching it ends the save.
-                If rowData.IsNewRow Then Exit Sub
+                If rowData.IsNewRow Then Exit For
                 'save current row
                 row = _DataTable.NewRow
 
@@ -1332,6 +1346,7 @@ Public Class DataForm
         Dim blRetVal As Boolean = True
 
         message = String.Empty
+        _OverrideDeclined = False
 
         If iI = 0 Then
             Return True

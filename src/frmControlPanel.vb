@@ -167,12 +167,7 @@ Public Class frmControlPanel
     Private Sub SaveOpenSteps()
         If IsOpen(_ContactForm) Then _ContactForm.SaveDataToTable()
         For Each f As DataForm In _DataForms
-            If IsOpen(f) Then
-                ' Mono raises no RowValidating, where the grid computes its formula columns on
-                ' leaving a row; a silent check of a changed grid computes them before the save.
-                If f.IsDirty Then f.ValidateData(String.Empty)
-                f.SaveDataToTable()
-            End If
+            If IsOpen(f) Then f.SaveDataToTable()
         Next
     End Sub
 

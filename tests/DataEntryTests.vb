@@ -246,4 +246,62 @@ Public Class DataEntryTests
         End Using
     End Sub
 
+    ' Animal Imports with one changed row whose required Type is left empty.
+    Private Shared Function AnimalsWithoutType(ByVal panel As frmControlPanel) As DataForm
+        panel.btnAnimalImports.PerformClick()
+        Dim animals = OpenForm(Of DataForm)("Animal Imports")
+        TypeInto(animals.dgv, 1, 0, "Bull")
+        TypeInto(animals.dgv, 2, 0, "1")
+        TypeInto(animals.dgv, 3, 0, "1800")
+        Return animals
+    End Function
+
+    <Fact>
+    Public Sub AnOverrideAnsweredOnceIsNotAskedAgainAndMovesWithoutChangeKeepTheSavedData()
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            Dim animals = AnimalsWithoutType(panel)
+            AnswerMessageBox("LANDADOR", DialogResult.Yes)
+            animals.ToolStripButtonNext.PerformClick()
+            Dim bedding = OpenForm(Of DataForm)("Purchased Bedding & Other Imports")
+            Using again As Timer = AnswerMessageBox("LANDADOR", DialogResult.Yes)
+                bedding.ToolStripButtonPrevious.PerformClick()
+                Assert.True(again.Enabled)
+                panel.SaveDataFile(TempDataFile("moves.mnba"))
+                animals.ToolStripButtonNext.PerformClick()
+                bedding.ToolStripButtonPrevious.PerformClick()
+                Assert.True(again.Enabled)
+            End Using
+            Assert.False(panel.HasAnythingChanged)
+            Assert.Equal("Bull", panel._DataSet.Tables("AnimalImports").Rows(0)("Description"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NoToAnOverrideKeepsTheStepWithThatCellCurrent()
+        Using main As frmMain = ShowMain()
+            Dim animals = AnimalsWithoutType(main.frmControlPanel)
+            AnswerMessageBox("LANDADOR", DialogResult.No)
+            animals.ToolStripButtonNext.PerformClick()
+            Application.DoEvents()
+            Assert.True(animals.Visible)
+            Assert.Same(animals.dgv(0, 0), animals.dgv.CurrentCell)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AListRowCopiedAfterARowWithValuesStartsEmpty()
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            AddRow(panel._DataSet.Tables("FertilizerPurchases"), "Urea", "10", "46", "0", "0", "4.6", "0", "0")
+            panel.btnFertilizerPurchases.PerformClick()
+            Dim fertilizer = OpenForm(Of DataForm)("Fertilizer Purchases")
+            fertilizer.ListBox1.SelectedIndex = 1
+            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fertilizer.ListBox1, {EventArgs.Empty})
+            Assert.Equal("Ammonium nitrate", fertilizer.dgv(0, 1).Value)
+            Assert.Equal("0.00", fertilizer.dgv(1, 1).Value)
+            Assert.Equal("0.0000", fertilizer.dgv(5, 1).Value)
+        End Using
+    End Sub
+
 End Class

@@ -35,7 +35,8 @@ Friend Module TestSetup
     End Function
 
     ' Answers the next message box with this title as the user would, from inside its own loop.
-    Friend Sub AnswerMessageBox(ByVal title As String, ByVal answer As DialogResult)
+    ' The returned timer stays enabled until it has answered.
+    Friend Function AnswerMessageBox(ByVal title As String, ByVal answer As DialogResult) As Timer
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = title)
@@ -44,7 +45,8 @@ Friend Module TestSetup
                                    box.DialogResult = answer
                                End Sub
         timer.Start()
-    End Sub
+        Return timer
+    End Function
 
     <Runtime.InteropServices.DllImport("libX11")>
     Private Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
