@@ -11,14 +11,25 @@ Public Class DataEntryTests
         grid.EndEdit()
     End Sub
 
+    ' Opens Contact Information from the panel and types the farm name and both required acreages.
+    Private Shared Function ContactWithFarm(ByVal panel As frmControlPanel, ByVal farmName As String) As ContactForm
+        panel.btnContactInformation.PerformClick()
+        Dim contact = OpenForm(Of ContactForm)()
+        contact.txtFarmName.Text = farmName
+        contact.ntbTotalFarmAcres.Text = "300"
+        contact.ntbCropAcres.Text = "200"
+        Return contact
+    End Function
+
+    ' Raises a control's event through its protected On... method, as the user's click does.
+    Private Shared Sub Raise(ByVal target As Control, ByVal onMethod As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(onMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {e})
+    End Sub
+
     <Fact>
     Public Sub ContactEntriesReachTheTableUnderTheKeysTheReportReads()
         Using main As frmMain = ShowMain()
-            main.frmControlPanel.btnContactInformation.PerformClick()
-            Dim contact = OpenForm(Of ContactForm)()
-            contact.txtFarmName.Text = "Hill Top Farm"
-            contact.ntbTotalFarmAcres.Text = "300"
-            contact.ntbCropAcres.Text = "200"
+            Dim contact = ContactWithFarm(main.frmControlPanel, "Hill Top Farm")
             contact.txtAnimal1.Text = "Goats"
             contact.ntbCount1.Text = "12"
             contact.ntbWeight1.Text = "150"
@@ -148,11 +159,7 @@ Public Class DataEntryTests
         Dim dataFile As String = TempDataFile("mail.mnba")
         Using main As frmMain = ShowMain()
             Dim panel = main.frmControlPanel
-            panel.btnContactInformation.PerformClick()
-            Dim contact = OpenForm(Of ContactForm)()
-            contact.txtFarmName.Text = "Maple Ridge"
-            contact.ntbTotalFarmAcres.Text = "300"
-            contact.ntbCropAcres.Text = "200"
+            Dim contact = ContactWithFarm(panel, "Maple Ridge")
             contact.txtEmail.Text = "jo@mapleridge.com"
             contact.HomeToolStripButton.PerformClick()
             Assert.Equal("jo@mapleridge.com", contact.llEmail.Text)
@@ -215,7 +222,7 @@ Public Class DataEntryTests
             Dim step1 = OpenForm(Of DataForm)("Farm Crop Production")
             Dim header = step1.dgv.GetCellDisplayRectangle(-1, 1, False)
             Dim click As New MouseEventArgs(MouseButtons.Left, 1, header.X + 5, header.Y + 5, 0)
-            GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(step1.dgv, {click})
+            Raise(step1.dgv, "OnMouseClick", click)
             Assert.True(step1.ToolStripButtonDeleteRow.Enabled)
 
             AnswerMessageBox("Delete row?", DialogResult.Yes)
@@ -228,11 +235,7 @@ Public Class DataEntryTests
     <Fact>
     Public Sub TheContactFieldsStayInsideTheirGroupsAfterAVisit()
         Using main As frmMain = ShowMain()
-            main.frmControlPanel.btnContactInformation.PerformClick()
-            Dim contact = OpenForm(Of ContactForm)()
-            contact.txtFarmName.Text = "Hill Farm"
-            contact.ntbTotalFarmAcres.Text = "300"
-            contact.ntbCropAcres.Text = "200"
+            Dim contact = ContactWithFarm(main.frmControlPanel, "Hill Farm")
             contact.HomeToolStripButton.PerformClick()
             main.frmControlPanel.btnContactInformation.PerformClick()
             Pump(500)
@@ -297,7 +300,7 @@ Public Class DataEntryTests
             panel.btnFertilizerPurchases.PerformClick()
             Dim fertilizer = OpenForm(Of DataForm)("Fertilizer Purchases")
             fertilizer.ListBox1.SelectedIndex = 1
-            GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(fertilizer.ListBox1, {EventArgs.Empty})
+            Raise(fertilizer.ListBox1, "OnDoubleClick", EventArgs.Empty)
             Assert.Equal("Ammonium nitrate", fertilizer.dgv(0, 1).Value)
             Assert.Equal("0.00", fertilizer.dgv(1, 1).Value)
             Assert.Equal("0.0000", fertilizer.dgv(5, 1).Value)
