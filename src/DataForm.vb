@@ -548,10 +548,10 @@ Public Class DataForm
                     'Note that the entered data is as per the current culture
                     sVal = sVal.Replace(CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator, String.Empty)
 
-                    ' A format containing the culture decimal separator means a Double column. Any
-                    ' other numeric format is parsed as Integer, so "1.5" fails in an integer
-                    ' column.
-                    If colData.Format.Contains(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator) Then
+                    ' A format containing a decimal point, which a format string writes as "." in
+                    ' every culture, means a Double column. Any other numeric format is parsed as
+                    ' Integer, so "1.5" fails in an integer column.
+                    If colData.Format.Contains(".") Then
                         dblVal = Double.Parse(sVal)
                         value = dblVal.ToString(colData.Format)
                         b = True
@@ -670,7 +670,7 @@ Public Class DataForm
             'Note that the entered data is as per the current culture
             str = str.Replace(CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator, String.Empty)
 
-            If col.Format.Contains(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator) Then
+            If col.Format.Contains(".") Then
                 dVal = Single.Parse(str)  'will throw exception for a bad value
 
             Else
@@ -807,6 +807,8 @@ Public Class DataForm
         ' Every referenced column must hold a value in this row before the formula runs. On the
         ' first empty one, focus moves to that cell and False is returned.
         For k As Integer = 0 To varName.Count - 1
+            ' Text before the first column reference, such as a function name, leaves no number.
+            If varName(k).Length = 0 Then Continue For
             Try
                 vari = Integer.Parse(varName(k))
 
@@ -1053,7 +1055,7 @@ Public Class DataForm
                 e.Row.Cells(idx).Value = CBool(col.InitialValue)
             Else
                 If Not String.IsNullOrEmpty(col.InitialValue) Then
-                    If col.Format.Contains(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator) Then
+                    If col.Format.Contains(".") Then
                         Dim dblVal As Double = CDbl(col.InitialValue)
                         e.Row.Cells(idx).Value = dblVal.ToString(col.Format)
                     Else
@@ -1237,6 +1239,7 @@ Public Class DataForm
             If _AllowAdd = False Then
                 dgv.Rows.Add(1)
             End If
+            _validatingDataSilent = False
             Exit Sub
         End If
 
@@ -1254,7 +1257,7 @@ Public Class DataForm
             ' With adding off, the grid holds a single row and every table row is written into row
             ' 0.
             If _AllowAdd = False Then
-                dgv.Rows.Add(1)
+                If dgv.Rows.Count = 0 Then dgv.Rows.Add(1)
                 RowIndex = 0
             Else
                 RowIndex = dgv.Rows.AddCopy(0)
@@ -1294,7 +1297,7 @@ Public Class DataForm
                         If sVal = "Concentrate" Then sVal = "Grain"
                         rowNew.Cells(idx).Value = sVal
                     End If
-                ElseIf sColFormat.Contains(CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator) Then
+                ElseIf sColFormat.Contains(".") Then
                     If String.IsNullOrEmpty(sVal) Then
                         sVal = "0"
                     End If
@@ -1330,7 +1333,7 @@ Public Class DataForm
         dgv.AllowUserToAddRows = _AllowAdd
         dgv.AllowUserToDeleteRows = _AllowAdd
         Me.Cursor = curCursor
-        _validatingDataSilent = Not Showit
+        _validatingDataSilent = False
         ' The grid now matches _DataTable, so loading does not count as a change.
         _IsDirty = False
 

@@ -154,7 +154,8 @@ Module PreviousDataImport
                         End If
                     End If
                     If Not (String.IsNullOrEmpty(EachRow.Item(20).ToString)) Then
-                        If EachRow.Item(20).ToString <> "0" Then
+                        ' A row without a numeric type in column 23 is skipped.
+                        If EachRow.Item(20).ToString <> "0" AndAlso IsNumeric(EachRow.Item(23)) Then
                             Dim header20 As String = EachRow.Item(20).ToString
                             newrow = _datatableAnimalImports.NewRow()
                             ' Sheet columns 20 to 22 go to table columns 1 to 3. Table column 0 is
@@ -162,10 +163,7 @@ Module PreviousDataImport
                             newrow.Item(1) = EachRow.Item(20)
                             newrow.Item(2) = EachRow.Item(21)
                             newrow.Item(3) = EachRow.Item(22)
-                            ' Sheet column 23 is stored one lower, so 3 becomes 2. CInt throws on
-                            ' text that is not a number, including an empty cell. Nothing in this
-                            ' function catches that, so rows already added by earlier sections and
-                            ' rows stay in the tables.
+                            ' Sheet column 23 is stored one lower, so 3 becomes 2.
                             newrow.Item(0) = CInt(EachRow.Item(23)) - 1
                             ' Reads the stored value back and converts it to an integer again
                             ' before the row is added.
@@ -200,12 +198,11 @@ Module PreviousDataImport
                         End If
                     End If
                     If Not (String.IsNullOrEmpty(EachRow.Item(34).ToString)) Then
-                        If EachRow.Item(34).ToString <> "0" Then
+                        If EachRow.Item(34).ToString <> "0" AndAlso IsNumeric(EachRow.Item(33)) Then
                             Dim header34 As String = EachRow.Item(34).ToString
                             newrow = _datatableAnimalExports.NewRow()
-                            ' The index comes from column 33, but the entry is gated on column 34.
-                            ' If column 34 is filled and column 33 is empty, CInt throws. Example:
-                            ' 4 in column 33 is stored as 3.
+                            ' The index comes from column 33, and a row without a numeric one is
+                            ' skipped. Example: 4 in column 33 is stored as 3.
                             newrow.Item(0) = CInt(EachRow.Item(33)) - 1
                             newrow.Item(1) = EachRow.Item(34)
                             newrow.Item(2) = EachRow.Item(35)
@@ -464,11 +461,11 @@ Module PreviousDataImport
                                 newrow.Item(1) = EachRow.Item(61)
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
-                            If Not (String.IsNullOrEmpty(EachRow.Item(63).ToString)) Then
+                            If IsNumeric(EachRow.Item(63)) Then
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "WatershedPrimary"
-                                ' CInt throws on text that is not a number. A value of 18 is
-                                ' stored as 0, and any other number is kept unchanged.
+                                ' Only a number is read. A value of 18 is stored as 0, and any
+                                ' other number is kept unchanged.
                                 Dim value4 As Integer = CInt(EachRow.Item(63))
                                 If value4 = 18 Then
                                     value4 = 0
@@ -491,11 +488,10 @@ Module PreviousDataImport
                                 newrow.Item(1) = EachRow.Item(61)
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
-                            If Not (String.IsNullOrEmpty(EachRow.Item(63).ToString)) Then
+                            If IsNumeric(EachRow.Item(63)) Then
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "WatershedSecondary"
-                                ' Same conversion as for the primary entry: 18 is stored as 0, and
-                                ' CInt throws on non-numeric text.
+                                ' Same conversion as for the primary entry: 18 is stored as 0.
                                 Dim value4 As Integer = CInt(EachRow.Item(63))
                                 If value4 = 18 Then
                                     value4 = 0

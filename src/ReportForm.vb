@@ -227,7 +227,7 @@ Public Class ReportForm
             Case "entereddata"
                 wbEnteredData.ShowPrintDialog()
             Case "annualnutrientmassbalance"
-                wbAnnualLANDADOR.ShowPrintPreviewDialog()
+                wbAnnualLANDADOR.ShowPrintDialog()
             Case "distributionofnutrientimports&exports"
                 wbDistribution.ShowPrintDialog()
             Case "itemizednutrientimports&exports(%)"

@@ -728,14 +728,15 @@ Partial Public Module ReportGenerator
             milklbs = CSng(ds.Tables("milksold").Rows(0)("Milk, lbs/year"))
             _data.Add("total milk lbs", milklbs)
             'N10
-            milkprot = CSng(ds.Tables("milksold").Rows(0)("Milk Protein (%)"))
+            ' An empty protein, N, P or K cell counts as 0, as a blank numeric entry does in the grid.
+            If Not IsDBNull(ds.Tables("milksold").Rows(0)("Milk Protein (%)")) Then milkprot = CSng(ds.Tables("milksold").Rows(0)("Milk Protein (%)"))
             _data.Add("milk protein", milkprot)
             ' With zero pounds, total milk lbs is still recorded as 0, but the milk N, P and K
             ' keys get MissingFloat and nothing is added to the export totals.
             If milklbs > 0 Then
-                NECexpM = CSng(ds.Tables("milksold").Rows(0)("N"))
-                NECpM = CSng(ds.Tables("milksold").Rows(0)("P"))
-                NECkM = CSng(ds.Tables("milksold").Rows(0)("K"))
+                If Not IsDBNull(ds.Tables("milksold").Rows(0)("N")) Then NECexpM = CSng(ds.Tables("milksold").Rows(0)("N"))
+                If Not IsDBNull(ds.Tables("milksold").Rows(0)("P")) Then NECpM = CSng(ds.Tables("milksold").Rows(0)("P"))
+                If Not IsDBNull(ds.Tables("milksold").Rows(0)("K")) Then NECkM = CSng(ds.Tables("milksold").Rows(0)("K"))
 
                 _data.Add("Exports Milk N tons", NECexpM)
                 _data.Add("Exports Milk P tons", NECpM)
@@ -1503,15 +1504,21 @@ Partial Public Module ReportGenerator
         _data.Add("Farm produced feed%", perpurchasedfeed)
         perpurchasedfeed = (WH158tm - totalCropDMForageTons) / totalfeeddm
         _data.Add("Farm produced forage%", perpurchasedfeed)
-        perpurchasedfeed = (WH157tm - totalCropDMForageTons - WH158tm) / totalfeeddm
+        perpurchasedfeed = (WH157tm - totalCropDMTons - WH158tm + totalCropDMForageTons) / totalfeeddm
         _data.Add("Farm produced grain%", perpurchasedfeed)
 
-        perpurchasedfeed = NFimp17 * tonsToLbs / animalunits
-        _data.Add("Lbs Remaining per au N", perpurchasedfeed)
-        perpurchasedfeed = NtotR17 * tonsToLbs / animalunits
-        _data.Add("Lbs Remaining per au P", perpurchasedfeed)
-        perpurchasedfeed = NFer17 * tonsToLbs / animalunits
-        _data.Add("Lbs Remaining per au K", perpurchasedfeed)
+        If animalunits > 0 Then
+            perpurchasedfeed = NFimp17 * tonsToLbs / animalunits
+            _data.Add("Lbs Remaining per au N", perpurchasedfeed)
+            perpurchasedfeed = NtotR17 * tonsToLbs / animalunits
+            _data.Add("Lbs Remaining per au P", perpurchasedfeed)
+            perpurchasedfeed = NFer17 * tonsToLbs / animalunits
+            _data.Add("Lbs Remaining per au K", perpurchasedfeed)
+        Else
+            _data.Add("Lbs Remaining per au N", MissingFloat)
+            _data.Add("Lbs Remaining per au P", MissingFloat)
+            _data.Add("Lbs Remaining per au K", MissingFloat)
+        End If
 
         ' With no milking cows these per-cow values are 0, while TotalNremainCow below uses
         ' MissingFloat.
@@ -1618,7 +1625,11 @@ Partial Public Module ReportGenerator
         End If
         'total_unaccounted_for_N_lbs_per_au
         total_unaccounted_for_N_lbs = total_unaccounted_for_N_tons * tonsToLbs
-        total_unaccounted_for_N_lbs_per_au = total_unaccounted_for_N_lbs / animalunits
+        If animalunits > 0 Then
+            total_unaccounted_for_N_lbs_per_au = total_unaccounted_for_N_lbs / animalunits
+        Else
+            total_unaccounted_for_N_lbs_per_au = MissingFloat
+        End If
         _data.Add("TotalNremainAu", total_unaccounted_for_N_lbs_per_au)
 
 

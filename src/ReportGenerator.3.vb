@@ -573,9 +573,9 @@ Partial Public Module ReportGenerator
         If ds.Tables("MilkSold").Rows.Count > 0 AndAlso Not IsDBNull(ds.Tables("milksold").Rows(0).Item("Milk, lbs/year")) Then
             MilkSold = CSng(ds.Tables("milksold").Rows(0).Item("Milk, lbs/year"))
             If MilkSold > 0.0F Then
-                MilkSoldN = CSng(ds.Tables("milksold").Rows(0).Item("N"))
-                MilkSoldP = CSng(ds.Tables("milksold").Rows(0).Item("P"))
-                MilkSoldK = CSng(ds.Tables("milksold").Rows(0).Item("K"))
+                If Not IsDBNull(ds.Tables("milksold").Rows(0).Item("N")) Then MilkSoldN = CSng(ds.Tables("milksold").Rows(0).Item("N"))
+                If Not IsDBNull(ds.Tables("milksold").Rows(0).Item("P")) Then MilkSoldP = CSng(ds.Tables("milksold").Rows(0).Item("P"))
+                If Not IsDBNull(ds.Tables("milksold").Rows(0).Item("K")) Then MilkSoldK = CSng(ds.Tables("milksold").Rows(0).Item("K"))
 
                 rpt.Replace("_Milk_N1", MilkSoldN.ToString("0.00"))
                 rpt.Replace("_Milk_P1", MilkSoldP.ToString("0.00"))
@@ -1193,10 +1193,10 @@ Partial Public Module ReportGenerator
             End If
 
             ' Percent total production from homegrown non-forage crops
-            If (TotalHarvestedDM - ForageSalesDM - ForageHarvestedDM) > 0.0F Then
-                ' Homegrown non-forage DM is total harvested minus forage harvested, with forage
-                ' sales also taken out.
-                Nums = (TotalHarvestedDM - ForageSalesDM - ForageHarvestedDM) / TotalProductionDM
+            If (TotalHarvestedDM - CropSalesDM + ForageSalesDM - ForageHarvestedDM) > 0.0F Then
+                ' Homegrown non-forage DM is total harvested minus forage harvested, with the
+                ' non-forage sales (crop sales less forage sales) also taken out.
+                Nums = (TotalHarvestedDM - CropSalesDM + ForageSalesDM - ForageHarvestedDM) / TotalProductionDM
                 rpt.Replace("_FPF_3", Nums.ToString("0%"))
             Else
                 rpt.Replace("_FPF_3", missingValue)

@@ -2,15 +2,6 @@ Imports LANDADOR
 
 Public Class DataEntryTests
 
-    ' Types into a grid cell as a user does: the cell becomes current, its editor takes the text
-    ' and the edit ends.
-    Private Shared Sub TypeInto(ByVal grid As DataGridView, ByVal column As Integer, ByVal row As Integer, ByVal text As String)
-        grid.CurrentCell = grid(column, row)
-        grid.BeginEdit(True)
-        grid.EditingControl.Text = text
-        grid.EndEdit()
-    End Sub
-
     ' Opens Contact Information from the panel and types the farm name and both required acreages.
     Private Shared Function ContactWithFarm(ByVal panel As frmControlPanel, ByVal farmName As String) As ContactForm
         panel.btnContactInformation.PerformClick()
@@ -125,6 +116,45 @@ Public Class DataEntryTests
             Assert.False(milk.ValidateData(messages))
             Assert.Contains("Column 4 (N) requires data to be entered in other columns", messages)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub AfterCancelAndNoAFailedCellStillShowsItsMessage()
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            AddRow(panel._DataSet.Tables("FeedPurchases"), "Corn grain", "100", "88", "9.0", "0.30", "0.40", "Grain", "0", "0", "0", "100", "1.2672", "0.2640", "0.3520")
+            panel.btnFeedPurchases.PerformClick()
+            Dim feed = OpenForm(Of DataForm)("Feed Purchases")
+            AnswerMessageBox("Cancel Action", DialogResult.No)
+            feed.ToolStripButtonCancel.PerformClick()
+            Using shown As Timer = AnswerMessageBox("Cell Validation Error", DialogResult.OK)
+                TypeInto(feed.dgv, 9, 0, "200")
+                Assert.False(shown.Enabled)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DecimalsTypedUnderACommaCultureAreKept()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using main As frmMain = ShowMain()
+                Dim panel = main.frmControlPanel
+                panel.btnMilkSold.PerformClick()
+                Dim milk = OpenForm(Of DataForm)("Milk Sold")
+                Using errors As Timer = AnswerMessageBox("LANDADOR Data Input Error", DialogResult.OK)
+                    TypeInto(milk.dgv, 0, 0, "2400000")
+                    TypeInto(milk.dgv, 1, 0, "3,9")
+                    Assert.True(errors.Enabled)
+                    TypeInto(milk.dgv, 2, 0, "3,2")
+                    milk.ToolStripButtonHome.PerformClick()
+                End Using
+                Assert.Equal("6,0188", panel._DataSet.Tables("MilkSold").Rows(0)("N"))
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>

@@ -43,6 +43,43 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub TheHomeGrownSharesAddUpWhenGrainAndForageAreSold()
+        Dim dataFile As String = TempDataFile("grain.mnba")
+        Using panel = NewPanel()
+            FillSampleFarm(panel._DataSet)
+            AddRow(panel._DataSet.Tables("FarmCropProduction"), "Corn grain", "0", "50", "False", "9.0", "0.30", "0.40", "Grain", "Dry", "4.00", Nothing, "0", "0")
+            AddRow(panel._DataSet.Tables("CropExports"), "Corn grain", "50", "88", "9.0", "0.30", "0.40", "Grain", "0", "0.6336", "0.1320", "0.1760")
+            panel.SaveDataFile(dataFile)
+            panel.MakeReports().Dispose()
+
+            ' Harvested 700 t forage + 200 t grain, bought 88 t, sold 17.6 t forage + 44 t grain:
+            ' 926.4 t in all, of which 682.4 t forage and 156 t grain are home-grown and kept.
+            Assert.Contains("<tr><td>Home-grown, used on farm</td><td>91%</td><td>74%</td><td>17%</td></tr>", Report(dataFile, "_BR.htm"))
+            Dim share = Function(key As String) CDbl(panel._DataSet.Tables("Access").Rows(0)(key))
+            Assert.Equal(share("Farm produced feed%") - share("Farm produced forage%"), share("Farm produced grain%"), 4)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AMilkRowWithoutProteinStillGivesTheReports()
+        Dim dataFile As String = TempDataFile("noprotein.mnba")
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            FillSampleFarm(panel._DataSet)
+            panel._DataSet.Tables("MilkSold").Rows.Clear()
+            panel.btnMilkSold.PerformClick()
+            Dim milk = OpenForm(Of DataForm)("Milk Sold")
+            TypeInto(milk.dgv, 0, 0, "2400000")
+            milk.ToolStripButtonHome.PerformClick()
+            panel.SaveDataFile(dataFile)
+            Using reports = panel.MakeReports()
+                Assert.NotNull(reports)
+            End Using
+        End Using
+        Assert.Contains("<tr><td>Milk sold (lbs/yr)</td><td>2,400,000</td></tr>", Report(dataFile, "_DataEntry.htm"))
+    End Sub
+
+    <Fact>
     Public Sub AFarmWithoutCropAcresGetsNoItemizedPoundsReport()
         Dim dataFile As String = TempDataFile("nocrops.mnba")
         Using panel = NewPanel()

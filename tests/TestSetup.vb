@@ -100,6 +100,15 @@ Friend Module TestSetup
         Return Application.OpenForms.OfType(Of T)().Last(Function(f) title Is Nothing OrElse f.Text = title)
     End Function
 
+    ' Types into a grid cell as a user does: the cell becomes current, its editor takes the text
+    ' and the edit ends.
+    Friend Sub TypeInto(ByVal grid As DataGridView, ByVal column As Integer, ByVal row As Integer, ByVal text As String)
+        grid.CurrentCell = grid(column, row)
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+    End Sub
+
     Friend Sub AddRow(ByVal table As DataTable, ParamArray values() As Object)
         table.Rows.Add(values)
     End Sub
