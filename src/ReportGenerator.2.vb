@@ -728,15 +728,14 @@ Partial Public Module ReportGenerator
             milklbs = CSng(ds.Tables("milksold").Rows(0)("Milk, lbs/year"))
             _data.Add("total milk lbs", milklbs)
             'N10
-            ' An empty protein, N, P or K cell counts as 0, as a blank numeric entry does in the grid.
-            If Not IsDBNull(ds.Tables("milksold").Rows(0)("Milk Protein (%)")) Then milkprot = CSng(ds.Tables("milksold").Rows(0)("Milk Protein (%)"))
+            milkprot = MilkValue(ds, "Milk Protein (%)")
             _data.Add("milk protein", milkprot)
             ' With zero pounds, total milk lbs is still recorded as 0, but the milk N, P and K
             ' keys get MissingFloat and nothing is added to the export totals.
             If milklbs > 0 Then
-                If Not IsDBNull(ds.Tables("milksold").Rows(0)("N")) Then NECexpM = CSng(ds.Tables("milksold").Rows(0)("N"))
-                If Not IsDBNull(ds.Tables("milksold").Rows(0)("P")) Then NECpM = CSng(ds.Tables("milksold").Rows(0)("P"))
-                If Not IsDBNull(ds.Tables("milksold").Rows(0)("K")) Then NECkM = CSng(ds.Tables("milksold").Rows(0)("K"))
+                NECexpM = MilkValue(ds, "N")
+                NECpM = MilkValue(ds, "P")
+                NECkM = MilkValue(ds, "K")
 
                 _data.Add("Exports Milk N tons", NECexpM)
                 _data.Add("Exports Milk P tons", NECpM)

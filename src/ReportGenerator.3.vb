@@ -573,9 +573,9 @@ Partial Public Module ReportGenerator
         If ds.Tables("MilkSold").Rows.Count > 0 AndAlso Not IsDBNull(ds.Tables("milksold").Rows(0).Item("Milk, lbs/year")) Then
             MilkSold = CSng(ds.Tables("milksold").Rows(0).Item("Milk, lbs/year"))
             If MilkSold > 0.0F Then
-                If Not IsDBNull(ds.Tables("milksold").Rows(0).Item("N")) Then MilkSoldN = CSng(ds.Tables("milksold").Rows(0).Item("N"))
-                If Not IsDBNull(ds.Tables("milksold").Rows(0).Item("P")) Then MilkSoldP = CSng(ds.Tables("milksold").Rows(0).Item("P"))
-                If Not IsDBNull(ds.Tables("milksold").Rows(0).Item("K")) Then MilkSoldK = CSng(ds.Tables("milksold").Rows(0).Item("K"))
+                MilkSoldN = MilkValue(ds, "N")
+                MilkSoldP = MilkValue(ds, "P")
+                MilkSoldK = MilkValue(ds, "K")
 
                 rpt.Replace("_Milk_N1", MilkSoldN.ToString("0.00"))
                 rpt.Replace("_Milk_P1", MilkSoldP.ToString("0.00"))

@@ -46,5 +46,13 @@ Partial Public Module ReportGenerator
 
 #End Region
 
+    ''' <summary>
+    ''' A cell of the first milk row as a number. An empty cell counts as 0, as a blank numeric
+    ''' entry does in the grid.
+    ''' </summary>
+    Private Function MilkValue(ByVal ds As DataSet, ByVal column As String) As Single
+        If IsDBNull(ds.Tables("milksold").Rows(0)(column)) Then Return 0
+        Return CSng(ds.Tables("milksold").Rows(0)(column))
+    End Function
 
 End Module
