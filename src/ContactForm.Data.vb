@@ -1,6 +1,4 @@
 Imports Shorty.Windows.Forms
-Imports Ionic.Zip
-Imports Eval3
 
 Partial Public Class ContactForm
   Inherits System.Windows.Forms.Form

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports Shorty
-Imports z = Shorty.Extensions
 
 Partial Public Module ReportGenerator
 

@@ -3,8 +3,6 @@ Imports System.Text
 Imports System.Data
 Imports System.Xml
 Imports System.IO
-Imports Ionic.Zip
-Imports Shorty
 Partial Public Module ReportGenerator
 
     ''' <summary>

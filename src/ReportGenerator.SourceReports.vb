@@ -1,8 +1,6 @@
 Imports System.IO
-Imports Ionic.Zip
 Imports System.Text
 Imports LANDADOR.ModGlobals
-Imports System.Runtime.InteropServices
 
 Partial Public Module ReportGenerator
 
