@@ -71,7 +71,7 @@ Module PreviousDataImport
             ' past the end of the sheet.
             Dim iRow As Integer = 0
             Dim newrow As DataRow
-            Dim i2 As Integer
+            Dim sheetCol As Integer
             'Fetch data from datatable
 
             For Each EachRow As DataRow In sheet1.Rows
@@ -86,34 +86,34 @@ Module PreviousDataImport
                     If Not (String.IsNullOrEmpty(EachRow.Item(0).ToString)) Then
                         If EachRow.Item(0).ToString <> "0" Then
                             newrow = _datatableFeedPurchases.NewRow()
-                            Dim i1 As Integer = 0
-                            i2 = 0
+                            Dim tableCol As Integer = 0
+                            sheetCol = 0
                             ' Sheet columns 0 to 5 go straight to table columns 0 to 5. From here
                             ' on the table index runs one ahead of the sheet index, because a type
                             ' column is inserted at table column 6.
-                            For counter17 As Integer = 0 To 5
-                                newrow.Item(i1) = EachRow.Item(i2)
-                                i1 += 1
-                                i2 += 1
+                            For counter As Integer = 0 To 5
+                                newrow.Item(tableCol) = EachRow.Item(sheetCol)
+                                tableCol += 1
+                                sheetCol += 1
                             Next
                             ' Sheet column 6 sets the type in table column 6. Any text other than
                             ' exactly "0" gives "TMR". An empty or DBNull cell converts to "" and
                             ' so also gives "TMR".
-                            If EachRow.Item(i2).ToString <> "0" Then
-                                newrow.Item(i1) = "TMR"
+                            If EachRow.Item(sheetCol).ToString <> "0" Then
+                                newrow.Item(tableCol) = "TMR"
                             Else
-                                newrow.Item(i1) = "Concentrate"
+                                newrow.Item(tableCol) = "Concentrate"
                             End If
-                            i1 += 1
+                            tableCol += 1
                             ' The loop runs three times and its counter is never used as an index.
-                            ' i2 carries on from 6, so sheet columns 6, 7 and 8 land in table
+                            ' sheetCol carries on from 6, so sheet columns 6, 7 and 8 land in table
                             ' columns 7, 8 and 9. Column 6 is therefore read twice: once as the
                             ' TMR flag above and once copied as a value. For example, a sheet row
                             ' using columns 0 to 8 fills table columns 0 to 9.
                             For counter As Integer = 6 To 8
-                                newrow.Item(i1) = EachRow.Item(i2)
-                                i1 += 1
-                                i2 += 1
+                                newrow.Item(tableCol) = EachRow.Item(sheetCol)
+                                tableCol += 1
+                                sheetCol += 1
                             Next
                             _datatableFeedPurchases.Rows.Add(newrow)
                         End If
@@ -121,18 +121,17 @@ Module PreviousDataImport
                     If Not (String.IsNullOrEmpty(EachRow.Item(9).ToString)) Then
                         If EachRow.Item(9).ToString <> "0" Then
                             newrow = _datatableFertilizerPurchases.NewRow()
-                            Dim i1 As Integer = 0
+                            Dim tableCol As Integer = 0
                             ' Sheet columns 9 to 13 go to table columns 0 to 4 in the same order.
-                            For counter04 As Integer = 9 To 13
-                                newrow.Item(i1) = EachRow.Item(counter04)
-                                i1 += 1
+                            For column As Integer = 9 To 13
+                                newrow.Item(tableCol) = EachRow.Item(column)
+                                tableCol += 1
                             Next
                             _datatableFertilizerPurchases.Rows.Add(newrow)
                         End If
                     End If
                     If Not (String.IsNullOrEmpty(EachRow.Item(14).ToString)) Then
                         If EachRow.Item(14).ToString <> "0" Then
-                            Dim header14 As String = EachRow.Item(14).ToString
                             newrow = _datatableFarmCropProduction.NewRow()
                             newrow.Item(0) = EachRow.Item(14)
                             newrow.Item(1) = EachRow.Item(15)
@@ -156,7 +155,6 @@ Module PreviousDataImport
                     If Not (String.IsNullOrEmpty(EachRow.Item(20).ToString)) Then
                         ' A row without a numeric type in column 23 is skipped.
                         If EachRow.Item(20).ToString <> "0" AndAlso IsNumeric(EachRow.Item(23)) Then
-                            Dim header20 As String = EachRow.Item(20).ToString
                             newrow = _datatableAnimalImports.NewRow()
                             ' Sheet columns 20 to 22 go to table columns 1 to 3. Table column 0 is
                             ' filled from column 23 below.
@@ -165,15 +163,11 @@ Module PreviousDataImport
                             newrow.Item(3) = EachRow.Item(22)
                             ' Sheet column 23 is stored one lower, so 3 becomes 2.
                             newrow.Item(0) = CInt(EachRow.Item(23)) - 1
-                            ' Reads the stored value back and converts it to an integer again
-                            ' before the row is added.
-                            newrow.Item(0) = CInt(newrow.Item(0).ToString)
                             _datatableAnimalImports.Rows.Add(newrow)
                         End If
                     End If
                     If Not (String.IsNullOrEmpty(EachRow.Item(24).ToString)) Then
                         If EachRow.Item(24).ToString <> "0" Then
-                            Dim header24 As String = EachRow.Item(24).ToString
                             newrow = _datatablePurchasedBeddingAndOtherImports.NewRow()
                             newrow.Item(0) = EachRow.Item(24)
                             newrow.Item(1) = EachRow.Item(25)
@@ -186,20 +180,18 @@ Module PreviousDataImport
                     End If
                     If Not (String.IsNullOrEmpty(EachRow.Item(30).ToString)) Then
                         If EachRow.Item(30).ToString <> "0" Then
-                            Dim header30 As String = EachRow.Item(30).ToString
+                            Dim milkLbs As String = EachRow.Item(30).ToString
                             newrow = _datatableMilkSold.NewRow()
                             ' Removes the current culture's group separator from the text. Where
                             ' that separator is a comma, "12,345" becomes "12345". Table column 1
                             ' is left unset, and sheet column 32 is not read.
-                            newrow.Item(0) = (header30.Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator, ""))
+                            newrow.Item(0) = (milkLbs.Replace(System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator, ""))
                             newrow.Item(2) = EachRow.Item(31)
                             _datatableMilkSold.Rows.Add(newrow)
-                            Dim RowCount As Integer = _datatableMilkSold.Rows.Count
                         End If
                     End If
                     If Not (String.IsNullOrEmpty(EachRow.Item(34).ToString)) Then
                         If EachRow.Item(34).ToString <> "0" AndAlso IsNumeric(EachRow.Item(33)) Then
-                            Dim header34 As String = EachRow.Item(34).ToString
                             newrow = _datatableAnimalExports.NewRow()
                             ' The index comes from column 33, and a row without a numeric one is
                             ' skipped. Example: 4 in column 33 is stored as 3.
@@ -207,13 +199,11 @@ Module PreviousDataImport
                             newrow.Item(1) = EachRow.Item(34)
                             newrow.Item(2) = EachRow.Item(35)
                             newrow.Item(3) = EachRow.Item(36)
-                            newrow.Item(0) = CInt(newrow.Item(0).ToString)
                             _datatableAnimalExports.Rows.Add(newrow)
                         End If
                     End If
                     If Not (String.IsNullOrEmpty(EachRow.Item(37).ToString)) Then
                         If EachRow.Item(37).ToString <> "0" Then
-                            Dim header37 As String = EachRow.Item(37).ToString
                             newrow = _datatableCropExports.NewRow()
                             newrow.Item(0) = EachRow.Item(37)
                             newrow.Item(1) = EachRow.Item(38)
@@ -235,7 +225,6 @@ Module PreviousDataImport
                     End If
                     If Not (String.IsNullOrEmpty(EachRow.Item(45).ToString)) Then
                         If EachRow.Item(45).ToString <> "0" Then
-                            Dim header45 As String = EachRow.Item(45).ToString
                             newrow = _datatableManureAndOtherExports.NewRow()
                             newrow.Item(0) = EachRow.Item(45)
                             newrow.Item(1) = EachRow.Item(46)
@@ -251,8 +240,8 @@ Module PreviousDataImport
                     ' spaces is treated as empty.
                     If Not (String.IsNullOrEmpty(EachRow.Item(66).ToString.Trim)) Then
                         If EachRow.Item(66).ToString.Trim <> "0" Then
-                            Dim header66 As String = EachRow.Item(66).ToString.Trim
-                            If Not (String.IsNullOrEmpty(header66)) Then
+                            Dim fieldName As String = EachRow.Item(66).ToString.Trim
+                            If Not (String.IsNullOrEmpty(fieldName)) Then
                                 newrow = _datatableFarmCropProduction.NewRow()
                                 newrow.Item(0) = EachRow.Item(66) 'FieldName
                                 ' Rows from this section always carry 0 here, while rows from the
@@ -288,7 +277,6 @@ Module PreviousDataImport
                         ' empty cell adds nothing.
                         Case 1
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "ProducerName"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -296,7 +284,6 @@ Module PreviousDataImport
                             End If
                         Case 2
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "FarmName"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -304,7 +291,6 @@ Module PreviousDataImport
                             End If
                         Case 3
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "Address"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -312,7 +298,6 @@ Module PreviousDataImport
                             End If
                         Case 4
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "CityStateZip"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -320,10 +305,10 @@ Module PreviousDataImport
                             End If
                         Case 5
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
+                                Dim phone As String = EachRow.Item(59).ToString
                                 ' The phone entry is stored only when isValidPhoneNumber accepts
                                 ' the text. Otherwise nothing is stored for it.
-                                If isValidPhoneNumber(header59) Then
+                                If isValidPhoneNumber(phone) Then
                                     newrow = _datatableContactInformation.NewRow()
                                     newrow.Item(0) = "Phone"
                                     newrow.Item(1) = EachRow.Item(59)
@@ -333,10 +318,10 @@ Module PreviousDataImport
 
                         Case 6
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
+                                Dim email As String = EachRow.Item(59).ToString
                                 ' The email entry is stored only when IsValidEmail accepts the
                                 ' text.
-                                If IsValidEmail(header59) Then
+                                If IsValidEmail(email) Then
                                     newrow = _datatableContactInformation.NewRow()
                                     newrow.Item(0) = "Email"
                                     newrow.Item(1) = EachRow.Item(59)
@@ -347,7 +332,6 @@ Module PreviousDataImport
 
                         Case 8
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "BalanceYear"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -355,7 +339,6 @@ Module PreviousDataImport
                             End If
                         Case 9
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "TotalFarmAcres"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -363,7 +346,6 @@ Module PreviousDataImport
                             End If
                         Case 10
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "CropAcres"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -371,7 +353,6 @@ Module PreviousDataImport
                             End If
                         Case 11
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "ManureAcres"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -379,23 +360,21 @@ Module PreviousDataImport
                             End If
                         Case 14
                             If Not (String.IsNullOrEmpty(EachRow.Item(60).ToString)) Then
-                                Dim header60 As String = EachRow.Item(60).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "MilkingNumber"
                                 newrow.Item(1) = EachRow.Item(60)
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
                             If Not (String.IsNullOrEmpty(EachRow.Item(61).ToString)) Then
-                                Dim header61 As String = EachRow.Item(61).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "MilkingWeight"
                                 newrow.Item(1) = EachRow.Item(61)
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
                             If Not (String.IsNullOrEmpty(EachRow.Item(63).ToString)) Then
-                                Dim header63 As String = EachRow.Item(63).ToString
+                                Dim collectorName As String = EachRow.Item(63).ToString
                                 ' "0" in this cell means no name, so no entry is added.
-                                If header63 <> "0" Then
+                                If collectorName <> "0" Then
                                     newrow = _datatableContactInformation.NewRow()
                                     newrow.Item(0) = "DataCollectionName"
                                     newrow.Item(1) = EachRow.Item(63)
@@ -404,14 +383,12 @@ Module PreviousDataImport
                             End If
                         Case 15
                             If Not (String.IsNullOrEmpty(EachRow.Item(60).ToString)) Then
-                                Dim header60 As String = EachRow.Item(60).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "Heifers1Number"
                                 newrow.Item(1) = EachRow.Item(60)
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
                             If Not (String.IsNullOrEmpty(EachRow.Item(61).ToString)) Then
-                                Dim header61 As String = EachRow.Item(61).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "Heifers1Weight"
                                 newrow.Item(1) = EachRow.Item(61)
@@ -422,8 +399,8 @@ Module PreviousDataImport
                                 ' isValidEmail accepts it.
                                 If EachRow.Item(63).ToString = "0" Then
                                 Else
-                                    Dim header63 As String = EachRow.Item(63).ToString
-                                    If isValidEmail(header63) Then
+                                    Dim collectorEmail As String = EachRow.Item(63).ToString
+                                    If isValidEmail(collectorEmail) Then
                                         newrow = _datatableContactInformation.NewRow()
                                         newrow.Item(0) = "DataCollectionEmail"
                                         newrow.Item(1) = EachRow.Item(63)
@@ -433,14 +410,12 @@ Module PreviousDataImport
                             End If
                         Case 16
                             If Not (String.IsNullOrEmpty(EachRow.Item(60).ToString)) Then
-                                Dim header60 As String = EachRow.Item(60).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "Heifers0Number"
                                 newrow.Item(1) = EachRow.Item(60)
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
                             If Not (String.IsNullOrEmpty(EachRow.Item(61).ToString)) Then
-                                Dim header61 As String = EachRow.Item(61).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "Heifers0Weight"
                                 newrow.Item(1) = EachRow.Item(61)
@@ -448,14 +423,12 @@ Module PreviousDataImport
                             End If
                         Case 17
                             If Not (String.IsNullOrEmpty(EachRow.Item(60).ToString)) Then
-                                Dim header60 As String = EachRow.Item(60).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "HeifersNumber"
                                 newrow.Item(1) = EachRow.Item(60)
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
                             If Not (String.IsNullOrEmpty(EachRow.Item(61).ToString)) Then
-                                Dim header61 As String = EachRow.Item(61).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "HeifersWeight"
                                 newrow.Item(1) = EachRow.Item(61)
@@ -466,23 +439,21 @@ Module PreviousDataImport
                                 newrow.Item(0) = "WatershedPrimary"
                                 ' Only a number is read. A value of 18 is stored as 0, and any
                                 ' other number is kept unchanged.
-                                Dim value4 As Integer = CInt(EachRow.Item(63))
-                                If value4 = 18 Then
-                                    value4 = 0
+                                Dim watershed As Integer = CInt(EachRow.Item(63))
+                                If watershed = 18 Then
+                                    watershed = 0
                                 End If
-                                newrow.Item(1) = value4
+                                newrow.Item(1) = watershed
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
                         Case 18
                             If Not (String.IsNullOrEmpty(EachRow.Item(60).ToString)) Then
-                                Dim header60 As String = EachRow.Item(60).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "BullsNumber"
                                 newrow.Item(1) = EachRow.Item(60)
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
                             If Not (String.IsNullOrEmpty(EachRow.Item(61).ToString)) Then
-                                Dim header61 As String = EachRow.Item(61).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "BullsWeight"
                                 newrow.Item(1) = EachRow.Item(61)
@@ -492,23 +463,21 @@ Module PreviousDataImport
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "WatershedSecondary"
                                 ' Same conversion as for the primary entry: 18 is stored as 0.
-                                Dim value4 As Integer = CInt(EachRow.Item(63))
-                                If value4 = 18 Then
-                                    value4 = 0
+                                Dim watershed As Integer = CInt(EachRow.Item(63))
+                                If watershed = 18 Then
+                                    watershed = 0
                                 End If
-                                newrow.Item(1) = value4
+                                newrow.Item(1) = watershed
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
                         Case 19
                             If Not (String.IsNullOrEmpty(EachRow.Item(60).ToString)) Then
-                                Dim header60 As String = EachRow.Item(60).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "OtherNumber"
                                 newrow.Item(1) = EachRow.Item(60)
                                 _datatableContactInformation.Rows.Add(newrow)
                             End If
                             If Not (String.IsNullOrEmpty(EachRow.Item(61).ToString)) Then
-                                Dim header61 As String = EachRow.Item(61).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "OtherWeight"
                                 newrow.Item(1) = EachRow.Item(61)
@@ -516,7 +485,6 @@ Module PreviousDataImport
                             End If
                         Case 20
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "DFBS"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -524,7 +492,6 @@ Module PreviousDataImport
                             End If
                         Case 21
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "FCDFS"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -532,7 +499,6 @@ Module PreviousDataImport
                             End If
                         Case 22
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "Organic"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -540,7 +506,6 @@ Module PreviousDataImport
                             End If
                         Case 23
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "Grazing"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -548,7 +513,6 @@ Module PreviousDataImport
                             End If
                         Case 24
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "CNMP"
                                 newrow.Item(1) = EachRow.Item(59)
@@ -556,7 +520,6 @@ Module PreviousDataImport
                             End If
                         Case 25
                             If Not (String.IsNullOrEmpty(EachRow.Item(59).ToString)) Then
-                                Dim header59 As String = EachRow.Item(59).ToString
                                 newrow = _datatableContactInformation.NewRow()
                                 newrow.Item(0) = "Cropware"
                                 newrow.Item(1) = EachRow.Item(59)
