@@ -14,8 +14,8 @@ Partial Public Module ReportGenerator
     Public Function BuildReportData(ByRef ds As DataSet) As Boolean
         'Build report detail data from report input dataset.
         'First create empty report dataset
-        Dim w, NtotF, NtotR, NFimp, NFer, N2impA, Nimp, NimpA, Nfix, NmiscK As Single
-        Dim ln As String
+        Dim w, totFertP, totMiscImportP, totFertN, totFertK, totAnimalImportK, totAnimalImportN, totAnimalImportP, totMiscImportN, totMiscImportK As Single
+        Dim balanceYear As String
         Dim iPath As String
         Dim farmName As String
         Dim animal1Weight, animal1Number, animal2Weight, animal2Number, animal3Weight, animal3Number As Integer
@@ -320,11 +320,11 @@ Partial Public Module ReportGenerator
 
             .RowFilter = "Item='BalanceYear'"
             If .Count > 0 Then
-                ln = .Item(0).Item("Value").ToString
+                balanceYear = .Item(0).Item("Value").ToString
             Else
-                ln = Now.Year.ToString
+                balanceYear = Now.Year.ToString
             End If
-            _data.Add("Year", ln)
+            _data.Add("Year", balanceYear)
 
             .RowFilter = "Item='WatershedPrimary'"
             If .Count > 0 Then
@@ -377,7 +377,7 @@ Partial Public Module ReportGenerator
             _data.Add("Farm Name", farmName)
             ' The id is the farm name, a space, then the year. It reads "undefined" plus the year
             ' when no farm name was entered.
-            _data.Add("id", farmName + " " + ln.ToString)
+            _data.Add("id", farmName + " " + balanceYear)
 
             .RowFilter = "Item='ProducerName'"
             If .Count > 0 Then
@@ -405,7 +405,7 @@ Partial Public Module ReportGenerator
         Dim totFeedP As Single = 0
         Dim totFeedK As Single = 0
         ' Live-weight pounds that make one animal unit.
-        Dim AnimToTon As Single = 1000
+        Dim lbsPerAnimalUnit As Single = 1000
 
         If ds.Tables("FeedPurchases").Rows.Count > 0 Then
             For Each r As DataRow In ds.Tables("FeedPurchases").Rows
@@ -413,7 +413,7 @@ Partial Public Module ReportGenerator
                 tN = CSng(r.Item("N"))
                 tP = CSng(r.Item("P"))
                 tK = CSng(r.Item("K"))
-                '1.2 sum imports K N P
+                'sum imports K N P
                 totFeedN += tN
                 totFeedP += tP
                 totFeedK += tK
@@ -470,21 +470,21 @@ Partial Public Module ReportGenerator
             _data.Add("Imports Feed K lbs acre", MissingFloat)
         End If
 
-        'N3 -- fertilizer imports
+        'fertilizer imports
         'set running total variables to 0
-        NFimp = 0.0
-        NtotF = 0.0
-        NFer = 0.0
+        totFertN = 0.0
+        totFertP = 0.0
+        totFertK = 0.0
         If ds.Tables("FertilizerPurchases").Rows.Count > 0 Then
             For Each r As DataRow In ds.Tables("FertilizerPurchases").Rows
                 'get current row NPK values
                 tN = CSng(r.Item("N"))
                 tP = CSng(r.Item("P"))
                 tK = CSng(r.Item("K"))
-                '1.4 sum imports K N P
-                NFimp += tN 'total imports fertilizer nitrogen
-                NtotF += tP 'total imports fertilizer phosphorus
-                NFer += tK 'total imports fertilizer potassium
+                'sum imports K N P
+                totFertN += tN 'total imports fertilizer nitrogen
+                totFertP += tP 'total imports fertilizer phosphorus
+                totFertK += tK 'total imports fertilizer potassium
 
                 'copy data
                 Dim _NPK As New NPK
@@ -495,24 +495,24 @@ Partial Public Module ReportGenerator
                 _FertIm.Add(_NPK)
             Next
             'write results to _data dictionary
-            _data.Add("Imports Fertilizer N tons", NFimp)
-            _data.Add("Imports Fertilizer P tons", NtotF)
-            _data.Add("Imports Fertilizer K tons", NFer)
+            _data.Add("Imports Fertilizer N tons", totFertN)
+            _data.Add("Imports Fertilizer P tons", totFertP)
+            _data.Add("Imports Fertilizer K tons", totFertK)
 
             'Per acre application
             If manureAcres > 0 Then
-                _data.Add("Imports Fertilizer N lbs manure acre", NFimp * tonsToLbs / manureAcres)
-                _data.Add("Imports Fertilizer P lbs manure acre", NtotF * tonsToLbs / manureAcres)
-                _data.Add("Imports Fertilizer K lbs manure acre", NFer * tonsToLbs / manureAcres)
+                _data.Add("Imports Fertilizer N lbs manure acre", totFertN * tonsToLbs / manureAcres)
+                _data.Add("Imports Fertilizer P lbs manure acre", totFertP * tonsToLbs / manureAcres)
+                _data.Add("Imports Fertilizer K lbs manure acre", totFertK * tonsToLbs / manureAcres)
             Else
                 _data.Add("Imports Fertilizer N lbs manure acre", MissingFloat)
                 _data.Add("Imports Fertilizer P lbs manure acre", MissingFloat)
                 _data.Add("Imports Fertilizer K lbs manure acre", MissingFloat)
             End If
             If tillableAcres > 0 Then
-                _data.Add("Imports Fertilizer N lbs acre", NFimp * tonsToLbs / tillableAcres)
-                _data.Add("Imports Fertilizer P lbs acre", NtotF * tonsToLbs / tillableAcres)
-                _data.Add("Imports Fertilizer K lbs acre", NFer * tonsToLbs / tillableAcres)
+                _data.Add("Imports Fertilizer N lbs acre", totFertN * tonsToLbs / tillableAcres)
+                _data.Add("Imports Fertilizer P lbs acre", totFertP * tonsToLbs / tillableAcres)
+                _data.Add("Imports Fertilizer K lbs acre", totFertK * tonsToLbs / tillableAcres)
             Else
                 _data.Add("Imports Fertilizer N lbs acre", MissingFloat)
                 _data.Add("Imports Fertilizer P lbs acre", MissingFloat)
@@ -520,9 +520,9 @@ Partial Public Module ReportGenerator
             End If
 
             'sum into combined totals
-            totalImportN += NFimp
-            totalImportP += NtotF
-            totalImportK += NFer
+            totalImportN += totFertN
+            totalImportP += totFertP
+            totalImportK += totFertK
         Else
             _data.Add("Imports Fertilizer N tons", MissingFloat)
             _data.Add("Imports Fertilizer P tons", MissingFloat)
@@ -536,22 +536,22 @@ Partial Public Module ReportGenerator
         End If
 
 
-        'N5 --imports animals
+        'imports animals
         'set running total variables to 0
-        Nimp = 0.0
-        NimpA = 0.0
-        N2impA = 0.0
+        totAnimalImportN = 0.0
+        totAnimalImportP = 0.0
+        totAnimalImportK = 0.0
         If ds.Tables("AnimalImports").Rows.Count > 0 Then
             'setup xml and get listing of animals
-            Dim vr As DataSet = New DataSet
+            Dim animalXml As DataSet = New DataSet
             ' The animal XML is read only when there are animal rows to price, and it is read
             ' again for exports.
-            vr.ReadXml(iPath)
+            animalXml.ReadXml(iPath)
 
             Dim dvAnimalsDescs As Dictionary(Of Integer, String) = GetAnimalsListFromXML("Import")
 
             'import xml data of animal types
-            Dim AnimalList As New DataView(vr.Tables(0))
+            Dim AnimalList As New DataView(animalXml.Tables(0))
 
             For Each r As DataRow In ds.Tables("AnimalImports").Rows
                 'lookup animal data in AnimalsNPK.xml
@@ -561,10 +561,10 @@ Partial Public Module ReportGenerator
                 tN = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.N / 100) / tonsToLbs
                 tP = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.P / 100) / tonsToLbs
                 tK = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.K / 100) / tonsToLbs
-                '1.5 sum imports K N P
-                Nimp += tN
-                NimpA += tP
-                N2impA += tK
+                'sum imports K N P
+                totAnimalImportN += tN
+                totAnimalImportP += tP
+                totAnimalImportK += tK
                 'copy data
                 Dim _NPK As New NPK
                 _NPK.Name = CStr(r.Item("Description")).Trim
@@ -574,24 +574,24 @@ Partial Public Module ReportGenerator
                 _AnIm.Add(_NPK)
             Next
             'write results to _data dictionary
-            _data.Add("Imports Animals N tons", Nimp)
-            _data.Add("Imports Animals P tons", NimpA)
-            _data.Add("Imports Animals K tons", N2impA)
+            _data.Add("Imports Animals N tons", totAnimalImportN)
+            _data.Add("Imports Animals P tons", totAnimalImportP)
+            _data.Add("Imports Animals K tons", totAnimalImportK)
 
             'Per acre application
             If manureAcres > 0 Then
-                _data.Add("Imports Animals N lbs manure acre", Nimp * tonsToLbs / manureAcres)
-                _data.Add("Imports Animals P lbs manure acre", NimpA * tonsToLbs / manureAcres)
-                _data.Add("Imports Animals K lbs  manureacre", N2impA * tonsToLbs / manureAcres)
+                _data.Add("Imports Animals N lbs manure acre", totAnimalImportN * tonsToLbs / manureAcres)
+                _data.Add("Imports Animals P lbs manure acre", totAnimalImportP * tonsToLbs / manureAcres)
+                _data.Add("Imports Animals K lbs  manureacre", totAnimalImportK * tonsToLbs / manureAcres)
             Else
                 _data.Add("Imports Animals N lbs manure acre", MissingFloat)
                 _data.Add("Imports Animals P lbs manure acre", MissingFloat)
                 _data.Add("Imports Animals K lbs  manureacre", MissingFloat)
             End If
             If tillableAcres > 0 Then
-                _data.Add("Imports Animals N lbs acre", Nimp * tonsToLbs / tillableAcres)
-                _data.Add("Imports Animals P lbs acre", NimpA * tonsToLbs / tillableAcres)
-                _data.Add("Imports Animals K lbs acre", N2impA * tonsToLbs / tillableAcres)
+                _data.Add("Imports Animals N lbs acre", totAnimalImportN * tonsToLbs / tillableAcres)
+                _data.Add("Imports Animals P lbs acre", totAnimalImportP * tonsToLbs / tillableAcres)
+                _data.Add("Imports Animals K lbs acre", totAnimalImportK * tonsToLbs / tillableAcres)
             Else
                 _data.Add("Imports Animals N lbs acre", MissingFloat)
                 _data.Add("Imports Animals P lbs acre", MissingFloat)
@@ -599,9 +599,9 @@ Partial Public Module ReportGenerator
             End If
 
             'sum into combined totals
-            totalImportN += Nimp
-            totalImportP += NimpA
-            totalImportK += N2impA
+            totalImportN += totAnimalImportN
+            totalImportP += totAnimalImportP
+            totalImportK += totAnimalImportK
         Else
             _data.Add("Imports Animals N tons", MissingFloat)
             _data.Add("Imports Animals P tons", MissingFloat)
@@ -614,21 +614,21 @@ Partial Public Module ReportGenerator
             _data.Add("Imports Animals K lbs acre", MissingFloat)
         End If
 
-        'N6 and N7 -- misc imports
+        'misc imports
         'set running total variables to 0
-        Nfix = 0.0
-        NtotR = 0.0
-        NmiscK = 0.0
+        totMiscImportN = 0.0
+        totMiscImportP = 0.0
+        totMiscImportK = 0.0
         If ds.Tables("PurchasedBedding&OtherImports").Rows.Count > 0 Then
             For Each r As DataRow In ds.Tables("PurchasedBedding&OtherImports").Rows
                 'get current row NPK values
                 tN = CSng(r.Item("N"))
                 tP = CSng(r.Item("P"))
                 tK = CSng(r.Item("K"))
-                '1.6 sum imports K N P
-                Nfix += tN 'total bedding and other imports nitrogen
-                NtotR += tP 'total bedding and other imports phosphorus
-                NmiscK += tK 'total bedding and other imports potassium
+                'sum imports K N P
+                totMiscImportN += tN 'total bedding and other imports nitrogen
+                totMiscImportP += tP 'total bedding and other imports phosphorus
+                totMiscImportK += tK 'total bedding and other imports potassium
 
                 'copy data
                 Dim _NPK As New NPK
@@ -639,24 +639,24 @@ Partial Public Module ReportGenerator
                 _MsIm.Add(_NPK)
             Next
             'write results to _data dictionary
-            _data.Add("Imports Misc N tons", Nfix)
-            _data.Add("Imports Misc P tons", NtotR)
-            _data.Add("Imports Misc K tons", NmiscK)
+            _data.Add("Imports Misc N tons", totMiscImportN)
+            _data.Add("Imports Misc P tons", totMiscImportP)
+            _data.Add("Imports Misc K tons", totMiscImportK)
 
             'Per acre application
             If manureAcres > 0 Then
-                _data.Add("Imports Misc N lbs manure acre", Nfix * tonsToLbs / manureAcres)
-                _data.Add("Imports Misc P lbs manure acre", NtotR * tonsToLbs / manureAcres)
-                _data.Add("Imports Misc K lbs manure acre", NmiscK * tonsToLbs / manureAcres)
+                _data.Add("Imports Misc N lbs manure acre", totMiscImportN * tonsToLbs / manureAcres)
+                _data.Add("Imports Misc P lbs manure acre", totMiscImportP * tonsToLbs / manureAcres)
+                _data.Add("Imports Misc K lbs manure acre", totMiscImportK * tonsToLbs / manureAcres)
             Else
                 _data.Add("Imports Misc N lbs manure acre", MissingFloat)
                 _data.Add("Imports Misc P lbs manure acre", MissingFloat)
                 _data.Add("Imports Misc K lbs manure acre", MissingFloat)
             End If
             If tillableAcres > 0 Then
-                _data.Add("Imports Misc N lbs acre", Nfix * tonsToLbs / tillableAcres)
-                _data.Add("Imports Misc P lbs acre", NtotR * tonsToLbs / tillableAcres)
-                _data.Add("Imports Misc K lbs acre", NmiscK * tonsToLbs / tillableAcres)
+                _data.Add("Imports Misc N lbs acre", totMiscImportN * tonsToLbs / tillableAcres)
+                _data.Add("Imports Misc P lbs acre", totMiscImportP * tonsToLbs / tillableAcres)
+                _data.Add("Imports Misc K lbs acre", totMiscImportK * tonsToLbs / tillableAcres)
             Else
                 _data.Add("Imports Misc N lbs acre", MissingFloat)
                 _data.Add("Imports Misc P lbs acre", MissingFloat)
@@ -664,9 +664,9 @@ Partial Public Module ReportGenerator
             End If
 
             'sum into combined totals
-            totalImportN += Nfix
-            totalImportP += NtotR
-            totalImportK += NmiscK
+            totalImportN += totMiscImportN
+            totalImportP += totMiscImportP
+            totalImportK += totMiscImportK
         Else
             _data.Add("Imports Misc N tons", MissingFloat)
             _data.Add("Imports Misc P tons", MissingFloat)
@@ -717,53 +717,52 @@ Partial Public Module ReportGenerator
         End If
 
 
-        'N11 Milk Export
-        Dim NECexpM As Single = 0.0
+        'Milk Export
+        Dim milkN As Single = 0.0
         Dim milkprot As Single
-        Dim NECpM As Single = 0.0
-        Dim NECkM As Single = 0.0
+        Dim milkP As Single = 0.0
+        Dim milkK As Single = 0.0
         ' Milk is counted only when a row exists and its pounds are not null. Otherwise milklbs
         ' stays 0, which sends the per-cow and per-cwt figures below to 0.
         If ds.Tables("MilkSold").Rows.Count > 0 AndAlso Not IsDBNull(ds.Tables("milksold").Rows(0)("Milk, lbs/year")) Then
             milklbs = CSng(ds.Tables("milksold").Rows(0)("Milk, lbs/year"))
             _data.Add("total milk lbs", milklbs)
-            'N10
             milkprot = MilkValue(ds, "Milk Protein (%)")
             _data.Add("milk protein", milkprot)
             ' With zero pounds, total milk lbs is still recorded as 0, but the milk N, P and K
             ' keys get MissingFloat and nothing is added to the export totals.
             If milklbs > 0 Then
-                NECexpM = MilkValue(ds, "N")
-                NECpM = MilkValue(ds, "P")
-                NECkM = MilkValue(ds, "K")
+                milkN = MilkValue(ds, "N")
+                milkP = MilkValue(ds, "P")
+                milkK = MilkValue(ds, "K")
 
-                _data.Add("Exports Milk N tons", NECexpM)
-                _data.Add("Exports Milk P tons", NECpM)
-                _data.Add("Exports Milk K tons", NECkM)
+                _data.Add("Exports Milk N tons", milkN)
+                _data.Add("Exports Milk P tons", milkP)
+                _data.Add("Exports Milk K tons", milkK)
 
                 'copy data
                 Dim _NPK As New NPK
                 ' Milk is a single unnamed entry in its list.
                 _NPK.Name = String.Empty
-                _NPK.N = NECexpM
-                _NPK.P = NECpM
-                _NPK.K = NECkM
+                _NPK.N = milkN
+                _NPK.P = milkP
+                _NPK.K = milkK
                 _MilkEx.Add(_NPK)
 
                 'Per acre application
                 If manureAcres > 0 Then
-                    _data.Add("Exports Milk N lbs manure acre", NECexpM * tonsToLbs / manureAcres)
-                    _data.Add("Exports Milk P lbs manure acre", NECpM * tonsToLbs / manureAcres)
-                    _data.Add("Exports Milk K lbs manure acre", NECkM * tonsToLbs / manureAcres)
+                    _data.Add("Exports Milk N lbs manure acre", milkN * tonsToLbs / manureAcres)
+                    _data.Add("Exports Milk P lbs manure acre", milkP * tonsToLbs / manureAcres)
+                    _data.Add("Exports Milk K lbs manure acre", milkK * tonsToLbs / manureAcres)
                 Else
                     _data.Add("Exports Milk N lbs manure acre", MissingFloat)
                     _data.Add("Exports Milk P lbs manure acre", MissingFloat)
                     _data.Add("Exports Milk K lbs manure acre", MissingFloat)
                 End If
                 If tillableAcres > 0 Then
-                    _data.Add("Exports Milk N lbs acre", NECexpM * tonsToLbs / tillableAcres)
-                    _data.Add("Exports Milk P lbs acre", NECpM * tonsToLbs / tillableAcres)
-                    _data.Add("Exports Milk K lbs acre", NECkM * tonsToLbs / tillableAcres)
+                    _data.Add("Exports Milk N lbs acre", milkN * tonsToLbs / tillableAcres)
+                    _data.Add("Exports Milk P lbs acre", milkP * tonsToLbs / tillableAcres)
+                    _data.Add("Exports Milk K lbs acre", milkK * tonsToLbs / tillableAcres)
                 Else
                     _data.Add("Exports Milk N lbs acre", MissingFloat)
                     _data.Add("Exports Milk P lbs acre", MissingFloat)
@@ -771,9 +770,9 @@ Partial Public Module ReportGenerator
                 End If
 
                 'sum into combined totals
-                totalExportN += NECexpM
-                totalExportP += NECpM
-                totalExportK += NECkM
+                totalExportN += milkN
+                totalExportP += milkP
+                totalExportK += milkK
             Else
                 _data.Add("Exports Milk N tons", MissingFloat)
                 _data.Add("Exports Milk P tons", MissingFloat)
@@ -800,21 +799,21 @@ Partial Public Module ReportGenerator
             _data.Add("milk protein", MissingFloat)
         End If
 
-        'N12 N13 N14 -- Animal exports
+        'Animal exports
         'set running total variables to 0
-        Dim NtotA As Single = 0.0
-        Dim NAE As Single = 0.0
-        Dim N2AE As Single = 0.0
+        Dim totAnimalExportN As Single = 0.0
+        Dim totAnimalExportP As Single = 0.0
+        Dim totAnimalExportK As Single = 0.0
         If ds.Tables("AnimalExports").Rows.Count > 0 Then
 
             'setup xml and get listing of animals
-            Dim vr As DataSet = New DataSet
-            vr.ReadXml(iPath)
+            Dim animalXml As DataSet = New DataSet
+            animalXml.ReadXml(iPath)
 
             Dim dvAnimalsDescs As Dictionary(Of Integer, String) = GetAnimalsListFromXML("Export")
 
             'import xml data of animal types
-            Dim AnimalList As New DataView(vr.Tables(0))
+            Dim AnimalList As New DataView(animalXml.Tables(0))
 
             For Each r As DataRow In ds.Tables("AnimalExports").Rows
                 'lookup animal data in AnimalsNPK.xml
@@ -823,10 +822,10 @@ Partial Public Module ReportGenerator
                 tN = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.N / 100) / tonsToLbs
                 tP = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.P / 100) / tonsToLbs
                 tK = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.K / 100) / tonsToLbs
-                '1.14 sum exports K N P
-                NtotA += tN
-                NAE += tP
-                N2AE += tK
+                'sum exports K N P
+                totAnimalExportN += tN
+                totAnimalExportP += tP
+                totAnimalExportK += tK
                 'copy data
                 Dim _NPK As New NPK
                 ' A null Description makes CStr throw, so the row is kept with an empty name.
@@ -842,24 +841,24 @@ Partial Public Module ReportGenerator
 
             Next
             'write results to _data dictionary
-            _data.Add("Exports Animals N tons", NtotA)
-            _data.Add("Exports Animals P tons", NAE)
-            _data.Add("Exports Animals K tons", N2AE)
+            _data.Add("Exports Animals N tons", totAnimalExportN)
+            _data.Add("Exports Animals P tons", totAnimalExportP)
+            _data.Add("Exports Animals K tons", totAnimalExportK)
 
             'Per acre application
             If manureAcres > 0 Then
-                _data.Add("Exports Animals N lbs manure acre", NtotA * tonsToLbs / manureAcres)
-                _data.Add("Exports Animals P lbs manure acre", NAE * tonsToLbs / manureAcres)
-                _data.Add("Exports Animals K lbs manure acre", N2AE * tonsToLbs / manureAcres)
+                _data.Add("Exports Animals N lbs manure acre", totAnimalExportN * tonsToLbs / manureAcres)
+                _data.Add("Exports Animals P lbs manure acre", totAnimalExportP * tonsToLbs / manureAcres)
+                _data.Add("Exports Animals K lbs manure acre", totAnimalExportK * tonsToLbs / manureAcres)
             Else
                 _data.Add("Exports Animals N lbs manure acre", MissingFloat)
                 _data.Add("Exports Animals P lbs manure acre", MissingFloat)
                 _data.Add("Exports Animals K lbs manure acre", MissingFloat)
             End If
             If tillableAcres > 0 Then
-                _data.Add("Exports Animals N lbs acre", NtotA * tonsToLbs / tillableAcres)
-                _data.Add("Exports Animals P lbs acre", NAE * tonsToLbs / tillableAcres)
-                _data.Add("Exports Animals K lbs acre", N2AE * tonsToLbs / tillableAcres)
+                _data.Add("Exports Animals N lbs acre", totAnimalExportN * tonsToLbs / tillableAcres)
+                _data.Add("Exports Animals P lbs acre", totAnimalExportP * tonsToLbs / tillableAcres)
+                _data.Add("Exports Animals K lbs acre", totAnimalExportK * tonsToLbs / tillableAcres)
             Else
                 _data.Add("Exports Animals N lbs acre", MissingFloat)
                 _data.Add("Exports Animals P lbs acre", MissingFloat)
@@ -867,9 +866,9 @@ Partial Public Module ReportGenerator
             End If
 
             'sum into combined totals
-            totalExportN += NtotA
-            totalExportP += NAE
-            totalExportK += N2AE
+            totalExportN += totAnimalExportN
+            totalExportP += totAnimalExportP
+            totalExportK += totAnimalExportK
         Else
             _data.Add("Exports Animals N tons", MissingFloat)
             _data.Add("Exports Animals P tons", MissingFloat)
@@ -882,11 +881,11 @@ Partial Public Module ReportGenerator
             _data.Add("Exports Animals K lbs acre", MissingFloat)
         End If
 
-        'N15 -- Crop exports
+        'Crop exports
         'set running total variables to 0
-        Dim NEC As Single = 0.0
-        Dim NECM As Single = 0.0
-        Dim NECxx As Single = 0.0
+        Dim totCropExportN As Single = 0.0
+        Dim totCropExportP As Single = 0.0
+        Dim totCropExportK As Single = 0.0
         Dim totalCropDMTons As Single = 0.0
         Dim totalCropDMForageTons As Single = 0.0
         Dim t As Single
@@ -898,9 +897,9 @@ Partial Public Module ReportGenerator
                 tP = CSng(r.Item("P"))
                 tK = CSng(r.Item("K"))
                 ' the total N, P and K values.
-                NEC += tN
-                NECM += tP
-                NECxx += tK
+                totCropExportN += tN
+                totCropExportP += tP
+                totCropExportK += tK
                 ' Sold dry matter is tons per year × % DM / 100. These totals are subtracted from
                 ' farm production further down.
                 t = CSng(r.Item("Tons/yr")) * (CSng(r.Item("% DM")) / 100)
@@ -915,23 +914,23 @@ Partial Public Module ReportGenerator
                 _CropEx.Add(_NPK)
             Next
             'write results to _data dictionary
-            _data.Add("Exports Crops N tons", NEC)
-            _data.Add("Exports Crops P tons", NECM)
-            _data.Add("Exports Crops K tons", NECxx)
+            _data.Add("Exports Crops N tons", totCropExportN)
+            _data.Add("Exports Crops P tons", totCropExportP)
+            _data.Add("Exports Crops K tons", totCropExportK)
             'Per acre application
             If manureAcres > 0 Then
-                _data.Add("Exports Crops N lbs manure acre", NEC * tonsToLbs / manureAcres)
-                _data.Add("Exports Crops P lbs manure acre", NECM * tonsToLbs / manureAcres)
-                _data.Add("Exports Crops K lbs manure acre", NECxx * tonsToLbs / manureAcres)
+                _data.Add("Exports Crops N lbs manure acre", totCropExportN * tonsToLbs / manureAcres)
+                _data.Add("Exports Crops P lbs manure acre", totCropExportP * tonsToLbs / manureAcres)
+                _data.Add("Exports Crops K lbs manure acre", totCropExportK * tonsToLbs / manureAcres)
             Else
                 _data.Add("Exports Crops N lbs manure acre", MissingFloat)
                 _data.Add("Exports Crops P lbs manure acre", MissingFloat)
                 _data.Add("Exports Crops K lbs manure acre", MissingFloat)
             End If
             If tillableAcres > 0 Then
-                _data.Add("Exports Crops N lbs acre", NEC * tonsToLbs / tillableAcres)
-                _data.Add("Exports Crops P lbs acre", NECM * tonsToLbs / tillableAcres)
-                _data.Add("Exports Crops K lbs acre", NECxx * tonsToLbs / tillableAcres)
+                _data.Add("Exports Crops N lbs acre", totCropExportN * tonsToLbs / tillableAcres)
+                _data.Add("Exports Crops P lbs acre", totCropExportP * tonsToLbs / tillableAcres)
+                _data.Add("Exports Crops K lbs acre", totCropExportK * tonsToLbs / tillableAcres)
             Else
                 _data.Add("Exports Crops N lbs acre", MissingFloat)
                 _data.Add("Exports Crops P lbs acre", MissingFloat)
@@ -939,16 +938,16 @@ Partial Public Module ReportGenerator
             End If
 
             'sum into combined totals
-            totalExportN += NEC
-            totalExportP += NECM
-            totalExportK += NECxx
+            totalExportN += totCropExportN
+            totalExportP += totCropExportP
+            totalExportK += totCropExportK
 
             'additional elements needed to compute fertilization values
             _data.Add("Crops Sold DM tons", totalCropDMTons)
             _data.Add("Crops Sold DM forage", totalCropDMForageTons)
-            _data.Add("Crops Sold N", NEC)
-            _data.Add("Crops Sold P", NECM)
-            _data.Add("Crops Sold K", NECxx)
+            _data.Add("Crops Sold N", totCropExportN)
+            _data.Add("Crops Sold P", totCropExportP)
+            _data.Add("Crops Sold K", totCropExportK)
         Else
             _data.Add("Exports Crops N tons", MissingFloat)
             _data.Add("Exports Crops P tons", MissingFloat)
@@ -969,22 +968,22 @@ Partial Public Module ReportGenerator
             _data.Add("Crops Sold K", MissingFloat)
         End If
 
-        'N16 -- manure and other exports
-        Dim totalsN, totalsK, totalsP As Single
+        'manure and other exports
+        Dim totMiscExportN, totMiscExportK, totMiscExportP As Single
         'set running total variables to 0
-        totalsK = 0.0
-        totalsN = 0.0
-        totalsP = 0.0
+        totMiscExportK = 0.0
+        totMiscExportN = 0.0
+        totMiscExportP = 0.0
         If ds.Tables("Manure&OtherExports").Rows.Count > 0 Then
             For Each r As DataRow In ds.Tables("Manure&OtherExports").Rows
                 'get current row NPK values
                 tN = CSng(r.Item("N"))
                 tP = CSng(r.Item("P"))
                 tK = CSng(r.Item("K"))
-                '1.15 sum exports K N P
-                totalsN += tN
-                totalsP += tP
-                totalsK += tK
+                'sum exports K N P
+                totMiscExportN += tN
+                totMiscExportP += tP
+                totMiscExportK += tK
                 'copy data
                 Dim _NPK As New NPK
                 _NPK.Name = CStr(r.Item("Item")).Trim
@@ -994,24 +993,24 @@ Partial Public Module ReportGenerator
                 _MsEx.Add(_NPK)
             Next
             'write results to _data dictionary
-            _data.Add("Exports Misc N tons", totalsN)
-            _data.Add("Exports Misc P tons", totalsP)
-            _data.Add("Exports Misc K tons", totalsK)
+            _data.Add("Exports Misc N tons", totMiscExportN)
+            _data.Add("Exports Misc P tons", totMiscExportP)
+            _data.Add("Exports Misc K tons", totMiscExportK)
 
             'Per acre application
             If manureAcres > 0 Then
-                _data.Add("Exports Misc N lbs manure acre", totalsN * tonsToLbs / manureAcres)
-                _data.Add("Exports Misc P lbs manure acre", totalsP * tonsToLbs / manureAcres)
-                _data.Add("Exports Misc K lbs manure acre", totalsK * tonsToLbs / manureAcres)
+                _data.Add("Exports Misc N lbs manure acre", totMiscExportN * tonsToLbs / manureAcres)
+                _data.Add("Exports Misc P lbs manure acre", totMiscExportP * tonsToLbs / manureAcres)
+                _data.Add("Exports Misc K lbs manure acre", totMiscExportK * tonsToLbs / manureAcres)
             Else
                 _data.Add("Exports Misc N lbs manure acre", MissingFloat)
                 _data.Add("Exports Misc P lbs manure acre", MissingFloat)
                 _data.Add("Exports Misc K lbs manure acre", MissingFloat)
             End If
             If tillableAcres > 0 Then
-                _data.Add("Exports Misc N lbs acre", totalsN * tonsToLbs / tillableAcres)
-                _data.Add("Exports Misc P lbs acre", totalsP * tonsToLbs / tillableAcres)
-                _data.Add("Exports Misc K lbs acre", totalsK * tonsToLbs / tillableAcres)
+                _data.Add("Exports Misc N lbs acre", totMiscExportN * tonsToLbs / tillableAcres)
+                _data.Add("Exports Misc P lbs acre", totMiscExportP * tonsToLbs / tillableAcres)
+                _data.Add("Exports Misc K lbs acre", totMiscExportK * tonsToLbs / tillableAcres)
             Else
                 _data.Add("Exports Misc N lbs acre", MissingFloat)
                 _data.Add("Exports Misc P lbs acre", MissingFloat)
@@ -1020,9 +1019,9 @@ Partial Public Module ReportGenerator
 
 
             'sum into combined totals
-            totalExportN += totalsN
-            totalExportP += totalsP
-            totalExportK += totalsK
+            totalExportN += totMiscExportN
+            totalExportP += totMiscExportP
+            totalExportK += totMiscExportK
         Else
             _data.Add("Exports Misc N tons", MissingFloat)
             _data.Add("Exports Misc P tons", MissingFloat)
@@ -1073,27 +1072,27 @@ Partial Public Module ReportGenerator
         End If
 
 
-        'N17 nutrients remaining: total imports minus total exports
-        Dim NtotR17, NFimp17, NFer17 As Single
+        'nutrients remaining: total imports minus total exports
+        Dim remainingP, remainingN, remainingK As Single
 
         ' Remaining is imports minus exports. It is negative when more leaves the farm than
         ' arrives, and the per-acre, per-unit and per-cwt figures keep that sign.
-        NFimp17 = totalImportN - totalExportN
-        NtotR17 = totalImportP - totalExportP
-        NFer17 = totalImportK - totalExportK
-        _data.Add("Tons Remaining N", NFimp17)
-        _data.Add("Tons Remaining P", NtotR17)
-        _data.Add("Tons Remaining K", NFer17)
+        remainingN = totalImportN - totalExportN
+        remainingP = totalImportP - totalExportP
+        remainingK = totalImportK - totalExportK
+        _data.Add("Tons Remaining N", remainingN)
+        _data.Add("Tons Remaining P", remainingP)
+        _data.Add("Tons Remaining K", remainingK)
 
         'lbs per acre N, P, P2O5, K and K2O
         If manureAcres > 0 Then
-            _data.Add("Lbs Remaining per manure acre N", NFimp17 * tonsToLbs / manureAcres)
-            _data.Add("Lbs Remaining per manure acre P", NtotR17 * tonsToLbs / manureAcres)
+            _data.Add("Lbs Remaining per manure acre N", remainingN * tonsToLbs / manureAcres)
+            _data.Add("Lbs Remaining per manure acre P", remainingP * tonsToLbs / manureAcres)
             ' The factors 2.3 and 1.2 convert elemental P and K to P2O5 and K2O. For example, 100
             ' lbs P per acre is reported as 230 lbs P2O5 per acre.
-            _data.Add("Lbs Remaining per manure acre P2O5", NtotR17 * tonsToLbs * 2.3F / manureAcres)
-            _data.Add("Lbs Remaining per manure acre K", NFer17 * tonsToLbs / manureAcres)
-            _data.Add("Lbs Remaining per manure acre K2O", NFer17 * tonsToLbs * 1.2F / manureAcres)
+            _data.Add("Lbs Remaining per manure acre P2O5", remainingP * tonsToLbs * 2.3F / manureAcres)
+            _data.Add("Lbs Remaining per manure acre K", remainingK * tonsToLbs / manureAcres)
+            _data.Add("Lbs Remaining per manure acre K2O", remainingK * tonsToLbs * 1.2F / manureAcres)
         Else
             _data.Add("Lbs Remaining per manure acre N", MissingFloat)
             _data.Add("Lbs Remaining per manure acre P", MissingFloat)
@@ -1102,11 +1101,11 @@ Partial Public Module ReportGenerator
             _data.Add("Lbs Remaining per manure acre K2O", MissingFloat)
         End If
         If tillableAcres > 0 Then
-            _data.Add("Lbs Remaining per acre N", NFimp17 * tonsToLbs / tillableAcres)
-            _data.Add("Lbs Remaining per acre P", NtotR17 * tonsToLbs / tillableAcres)
-            _data.Add("Lbs Remaining per acre P2O5", NtotR17 * tonsToLbs * 2.3F / tillableAcres)
-            _data.Add("Lbs Remaining per acre K", NFer17 * tonsToLbs / tillableAcres)
-            _data.Add("Lbs Remaining per acre K2O", NFer17 * tonsToLbs * 1.2F / tillableAcres)
+            _data.Add("Lbs Remaining per acre N", remainingN * tonsToLbs / tillableAcres)
+            _data.Add("Lbs Remaining per acre P", remainingP * tonsToLbs / tillableAcres)
+            _data.Add("Lbs Remaining per acre P2O5", remainingP * tonsToLbs * 2.3F / tillableAcres)
+            _data.Add("Lbs Remaining per acre K", remainingK * tonsToLbs / tillableAcres)
+            _data.Add("Lbs Remaining per acre K2O", remainingK * tonsToLbs * 1.2F / tillableAcres)
         Else
             _data.Add("Lbs Remaining per acre N", MissingFloat)
             _data.Add("Lbs Remaining per acre P", MissingFloat)
@@ -1121,43 +1120,43 @@ Partial Public Module ReportGenerator
         Else
             _data.Add("%N from Feed", MissingFloat)
         End If
-        If NFimp > 0 Then
-            _data.Add("%N from Fertilizer", NFimp / totalImportN)
+        If totFertN > 0 Then
+            _data.Add("%N from Fertilizer", totFertN / totalImportN)
         Else
             _data.Add("%N from Fertilizer", MissingFloat)
         End If
 
-        If Nimp > 0 Then
-            _data.Add("%N from Animal Import", Nimp / totalImportN)
+        If totAnimalImportN > 0 Then
+            _data.Add("%N from Animal Import", totAnimalImportN / totalImportN)
         Else
             _data.Add("%N from Animal Import", MissingFloat)
         End If
 
-        If Nfix > 0 Then
-            _data.Add("%N from Misc Import", Nfix / totalImportN)
+        If totMiscImportN > 0 Then
+            _data.Add("%N from Misc Import", totMiscImportN / totalImportN)
         Else
             _data.Add("%N from Misc Import", MissingFloat)
         End If
 
         ' Export shares work the same way, measured against the combined export total for the
         ' nutrient.
-        If NECexpM > 0 Then
-            _data.Add("%N milk export", NECexpM / totalExportN)
+        If milkN > 0 Then
+            _data.Add("%N milk export", milkN / totalExportN)
         Else
             _data.Add("%N milk export", MissingFloat)
         End If
-        If NtotA > 0 Then
-            _data.Add("%N Animal export", NtotA / totalExportN)
+        If totAnimalExportN > 0 Then
+            _data.Add("%N Animal export", totAnimalExportN / totalExportN)
         Else
             _data.Add("%N Animal export", MissingFloat)
         End If
-        If NEC > 0 Then
-            _data.Add("%N Crop export", NEC / totalExportN)
+        If totCropExportN > 0 Then
+            _data.Add("%N Crop export", totCropExportN / totalExportN)
         Else
             _data.Add("%N Crop export", MissingFloat)
         End If
-        If totalsN > 0 Then
-            _data.Add("%N from misc export", totalsN / totalExportN)
+        If totMiscExportN > 0 Then
+            _data.Add("%N from misc export", totMiscExportN / totalExportN)
         Else
             _data.Add("%N from misc export", MissingFloat)
         End If
@@ -1167,39 +1166,39 @@ Partial Public Module ReportGenerator
         Else
             _data.Add("%P from feed", MissingFloat)
         End If
-        If NtotF > 0 Then
-            _data.Add("%P from fertilizer", NtotF / totalImportP)
+        If totFertP > 0 Then
+            _data.Add("%P from fertilizer", totFertP / totalImportP)
         Else
             _data.Add("%P from fertilizer", MissingFloat)
         End If
-        If NimpA > 0 Then
-            _data.Add("%P from Animal Import", NimpA / totalImportP)
+        If totAnimalImportP > 0 Then
+            _data.Add("%P from Animal Import", totAnimalImportP / totalImportP)
         Else
             _data.Add("%P from Animal Import", MissingFloat)
         End If
-        If NtotR > 0 Then
-            _data.Add("%P from Misc Import", NtotR / totalImportP)
+        If totMiscImportP > 0 Then
+            _data.Add("%P from Misc Import", totMiscImportP / totalImportP)
         Else
             _data.Add("%P from Misc Import", MissingFloat)
         End If
 
-        If NECpM > 0 Then
-            _data.Add("%P milk export", NECpM / totalExportP)
+        If milkP > 0 Then
+            _data.Add("%P milk export", milkP / totalExportP)
         Else
             _data.Add("%P milk export", MissingFloat)
         End If
-        If NAE > 0 Then
-            _data.Add("%P Animal export", NAE / totalExportP)
+        If totAnimalExportP > 0 Then
+            _data.Add("%P Animal export", totAnimalExportP / totalExportP)
         Else
             _data.Add("%P Animal export", MissingFloat)
         End If
-        If NECM > 0 Then
-            _data.Add("%P Crop export", NECM / totalExportP)
+        If totCropExportP > 0 Then
+            _data.Add("%P Crop export", totCropExportP / totalExportP)
         Else
             _data.Add("%P Crop export", MissingFloat)
         End If
-        If totalsP > 0 Then
-            _data.Add("%P from misc export", totalsP / totalExportP)
+        If totMiscExportP > 0 Then
+            _data.Add("%P from misc export", totMiscExportP / totalExportP)
         Else
             _data.Add("%P from misc export", MissingFloat)
         End If
@@ -1209,62 +1208,62 @@ Partial Public Module ReportGenerator
         Else
             _data.Add("%K from feed", MissingFloat)
         End If
-        If NFer > 0 Then
-            _data.Add("%K from fertilizer", NFer / totalImportK)
+        If totFertK > 0 Then
+            _data.Add("%K from fertilizer", totFertK / totalImportK)
         Else
             _data.Add("%K from fertilizer", MissingFloat)
         End If
-        If N2impA > 0 Then
-            _data.Add("%K from Animal Import", N2impA / totalImportK)
+        If totAnimalImportK > 0 Then
+            _data.Add("%K from Animal Import", totAnimalImportK / totalImportK)
         Else
             _data.Add("%K from Animal Import", MissingFloat)
         End If
-        If NmiscK > 0 Then
-            _data.Add("%K from Misc Import", NmiscK / totalImportK)
+        If totMiscImportK > 0 Then
+            _data.Add("%K from Misc Import", totMiscImportK / totalImportK)
         Else
             _data.Add("%K from Misc Import", MissingFloat)
         End If
 
-        If NECkM > 0 Then
-            _data.Add("%K milk export", NECkM / totalExportK)
+        If milkK > 0 Then
+            _data.Add("%K milk export", milkK / totalExportK)
         Else
             _data.Add("%K milk export", MissingFloat)
         End If
-        If N2AE > 0 Then
-            _data.Add("%K Animal export", N2AE / totalExportK)
+        If totAnimalExportK > 0 Then
+            _data.Add("%K Animal export", totAnimalExportK / totalExportK)
         Else
             _data.Add("%K Animal export", MissingFloat)
         End If
-        If NECxx > 0 Then
-            _data.Add("%K Crop export", NECxx / totalExportK)
+        If totCropExportK > 0 Then
+            _data.Add("%K Crop export", totCropExportK / totalExportK)
         Else
             _data.Add("%K Crop export", MissingFloat)
         End If
-        If totalsK > 0 Then
-            _data.Add("%K from misc export", totalsK / totalExportK)
+        If totMiscExportK > 0 Then
+            _data.Add("%K from misc export", totMiscExportK / totalExportK)
         Else
             _data.Add("%K from misc export", MissingFloat)
         End If
 
-        'F13 number of animal units
+        'number of animal units
         Dim animalWeightTotal As Double = milkingNumber * milkingWeight + heifers0Number * heifers0Weight + heifers1Number * heifers1Weight + heifersNumber * heifersWeight + bullsNumber * bullsWeight + otherNumber * otherWeight + animal1Number * animal1Weight + animal2Number * animal2Weight + animal3Number * animal3Weight
         ' The weight total above is built from Integer products and an Integer sum, converted to
         ' Double only at the end. A herd whose total live weight passes Integer.MaxValue raises an
-        ' OverflowException there. One animal unit is AnimToTon pounds of live weight. For
+        ' OverflowException there. One animal unit is lbsPerAnimalUnit pounds of live weight. For
         ' example, 100 cows at 1,400 lbs plus 50 heifers at 800 lbs total 180,000 lbs, which is
         ' 180 animal units.
-        Dim animalunits As Single = CSng(animalWeightTotal / AnimToTon)
+        Dim animalunits As Single = CSng(animalWeightTotal / lbsPerAnimalUnit)
         _data.Add("Animal Units", animalunits)
 
-        Dim AnimalDensity, AnimalToCow, milkPerCow As Double
+        Dim AnimalDensity, heifersPerCow, milkPerCow As Double
         ' Heifers of all three groups per milking cow; for example, 80 heifers with 100 cows give
         ' 0.8. With no milking cows the value is 0.
         If milkingNumber > 0 Then
-            AnimalToCow = (heifers0Number + heifers1Number + heifersNumber) / milkingNumber
+            heifersPerCow = (heifers0Number + heifers1Number + heifersNumber) / milkingNumber
         Else
-            AnimalToCow = 0
+            heifersPerCow = 0
         End If
-        _data.Add("cowtoheifer", AnimalToCow)
+        _data.Add("cowtoheifer", heifersPerCow)
 
         If milkingNumber > 0 Then
             milkPerCow = milklbs / milkingNumber
@@ -1288,14 +1287,14 @@ Partial Public Module ReportGenerator
         End If
         'get the largest legume acreage
         Dim legumeacre As Single = 0.0
-        Dim totalacre As Single = 0.0
+        Dim rowAcres As Single = 0.0
 
         ' This keeps the largest single crop row with any legume, not the sum. For example, rows
         ' of 40, 25 and 60 acres give 60. With no rows it stays 0.
         For Each r As DataRow In ds.Tables("FarmCropProduction").Rows
             If CInt(r.Item("% Legume")) > 0 Then
-                totalacre = CSng(r.Item("Acres"))
-                If totalacre > legumeacre Then legumeacre = totalacre
+                rowAcres = CSng(r.Item("Acres"))
+                If rowAcres > legumeacre Then legumeacre = rowAcres
             End If
         Next
         legumeAcres = legumeacre
@@ -1309,146 +1308,146 @@ Partial Public Module ReportGenerator
         End If
 
         'milk production per acre
-        Dim avgmilklbsPerCow As Double
+        Dim milkPerAcre As Double
         If manureAcres > 0 Then
-            avgmilklbsPerCow = milklbs / manureAcres
-            _data.Add("Milk Production (lbs/manure acre)", avgmilklbsPerCow)
+            milkPerAcre = milklbs / manureAcres
+            _data.Add("Milk Production (lbs/manure acre)", milkPerAcre)
         Else
             _data.Add("Milk Production (lbs/manure acre)", MissingFloat)
         End If
         If tillableAcres > 0 Then
-            avgmilklbsPerCow = milklbs / tillableAcres
-            _data.Add("Milk Production (lbs/acre)", avgmilklbsPerCow)
+            milkPerAcre = milklbs / tillableAcres
+            _data.Add("Milk Production (lbs/acre)", milkPerAcre)
         Else
             _data.Add("Milk Production (lbs/acre)", MissingFloat)
         End If
 
         'Crop Production Forage
-        Dim FPi157, FPi160, NfixationFactor As Single
-        Dim WH159tm As Single = 0.0
-        Dim FPiP As Single = 0.0
-        Dim FPiK As Single = 0.0
-        Dim FPi_IRTN As Single = 0.0
-        Dim FPi_IRTP As Single = 0.0
-        Dim FPi_IRTK As Single = 0.0
-        Dim WH157tm As Single = 0.0
-        Dim WH158tm As Single = 0.0
-        Dim FPi_IRT As Single = 0.0
-        Dim FPi_forageIRT As Single = 0.0
-        Dim FPi_Fixation As Single = 0.0
+        Dim adjustedDM, harvestedDM, NfixationFactor As Single
+        Dim totAdjustedN As Single = 0.0
+        Dim totAdjustedP As Single = 0.0
+        Dim totAdjustedK As Single = 0.0
+        Dim totHarvestedN As Single = 0.0
+        Dim totHarvestedP As Single = 0.0
+        Dim totHarvestedK As Single = 0.0
+        Dim totAdjustedDM As Single = 0.0
+        Dim totAdjustedForageDM As Single = 0.0
+        Dim totHarvestedDM As Single = 0.0
+        Dim totHarvestedForageDM As Single = 0.0
+        Dim legumeNFixation As Single = 0.0
         ' Numeric crop columns other than Dry Matter % are read with CSng and no null check. Feed
         ' Type, entry basis and Dry Matter % have the defaults set below.
         If ds.Tables("FarmCropProduction").Rows.Count > 0 Then
             For Each r As DataRow In ds.Tables("FarmCropProduction").Rows
-                Dim CP As Single = CSng(r.Item("% Legume"))
-                Dim TS As Single = CSng(r.Item("Acres"))
-                Dim SH As Single = CSng(r.Item("CP (%DM)")) / 100
-                Dim SI As Single = CSng(r.Item("P (%DM)")) / 100
-                Dim SJ As Single = CSng(r.Item("K (%DM)")) / 100
+                Dim legumePct As Single = CSng(r.Item("% Legume"))
+                Dim acres As Single = CSng(r.Item("Acres"))
+                Dim cpFraction As Single = CSng(r.Item("CP (%DM)")) / 100
+                Dim pFraction As Single = CSng(r.Item("P (%DM)")) / 100
+                Dim kFraction As Single = CSng(r.Item("K (%DM)")) / 100
 
-                Dim SM As String
+                Dim feedType As String
                 ' A blank Feed Type counts as forage here. In feed purchases and crop exports a
                 ' blank type never equals "forage", so there it is not counted as forage.
                 If IsDBNull(r.Item("Feed Type")) Then
-                    SM = "forage"
+                    feedType = "forage"
                 Else
-                    SM = r.Item("Feed Type").ToString.ToLower
+                    feedType = r.Item("Feed Type").ToString.ToLower
                 End If
-                Dim SO As String
+                Dim enteredAs As String
                 If IsDBNull(r.Item("Yield & Inventory Entered as")) Then
-                    SO = "dry"
+                    enteredAs = "dry"
                 Else
-                    SO = r.Item("Yield & Inventory Entered as").ToString.ToLower
+                    enteredAs = r.Item("Yield & Inventory Entered as").ToString.ToLower
                 End If
 
-                Dim QV As Single = CSng(r.Item("Yield (t/a)"))
-                Dim QW As Single
+                Dim yieldTons As Single = CSng(r.Item("Yield (t/a)"))
+                Dim dmFraction As Single
                 If IsDBNull(r.Item("Dry Matter %")) Then
-                    QW = 1
+                    dmFraction = 1
                 Else
-                    QW = CSng(r.Item("Dry Matter %")) / 100
+                    dmFraction = CSng(r.Item("Dry Matter %")) / 100
                 End If
                 ' A dry matter of 0 is treated like a blank, as 1. Without this, every as-fed row
                 ' with 0 entered would add nothing.
-                If QW = 0 Then QW = 1
-                Dim VB As Single = CSng(r.Item("Beg. Inventory (tons)"))
-                Dim VC As Single = CSng(r.Item("End Inventory (tons)"))
+                If dmFraction = 0 Then dmFraction = 1
+                Dim begInventory As Single = CSng(r.Item("Beg. Inventory (tons)"))
+                Dim endInventory As Single = CSng(r.Item("End Inventory (tons)"))
 
                 ' Only the lower-cased text "dry" takes this branch, and a blank entry becomes
                 ' "dry" above. Any other text is handled as as-fed.
-                If SO = "dry" Then
+                If enteredAs = "dry" Then
                     'production adjusted by inventory change
-                    FPi157 = TS * QV + VB - VC
+                    adjustedDM = acres * yieldTons + begInventory - endInventory
 
-                    WH157tm += FPi157 'total dm tons
-                    If SM = "forage" Then WH158tm += FPi157
+                    totAdjustedDM += adjustedDM 'total dm tons
+                    If feedType = "forage" Then totAdjustedForageDM += adjustedDM
                     'sum n p k for crop productions
-                    WH159tm += FPi157 * SH / 6.25F    ' 6.25 converts crude protein to N
-                    FPiP += FPi157 * SI
-                    FPiK += FPi157 * SJ
+                    totAdjustedN += adjustedDM * cpFraction / 6.25F    ' 6.25 converts crude protein to N
+                    totAdjustedP += adjustedDM * pFraction
+                    totAdjustedK += adjustedDM * kFraction
 
                     'crop production: acres times yield
-                    FPi160 = TS * QV
-                    FPi_IRT += FPi160
+                    harvestedDM = acres * yieldTons
+                    totHarvestedDM += harvestedDM
                     'for forage only capture forage
-                    If SM = "forage" Then FPi_forageIRT += FPi160
-                    FPi_IRTN += FPi160 * SH / 6.25F
-                    FPi_IRTP += FPi160 * SI
-                    FPi_IRTK += FPi160 * SJ
+                    If feedType = "forage" Then totHarvestedForageDM += harvestedDM
+                    totHarvestedN += harvestedDM * cpFraction / 6.25F
+                    totHarvestedP += harvestedDM * pFraction
+                    totHarvestedK += harvestedDM * kFraction
                 Else
                     'values entered as fed are adjusted by the dm
-                    FPi157 = TS * QV * QW + VB * QW - VC * QW
+                    adjustedDM = acres * yieldTons * dmFraction + begInventory * dmFraction - endInventory * dmFraction
 
-                    WH157tm += FPi157 'total dm tons
-                    If SM = "forage" Then WH158tm += FPi157
+                    totAdjustedDM += adjustedDM 'total dm tons
+                    If feedType = "forage" Then totAdjustedForageDM += adjustedDM
                     'sum n p k for crop productions
-                    WH159tm += FPi157 * SH / 6.25F    ' 6.25 converts crude protein to N
-                    FPiP += FPi157 * SI
-                    FPiK += FPi157 * SJ
+                    totAdjustedN += adjustedDM * cpFraction / 6.25F    ' 6.25 converts crude protein to N
+                    totAdjustedP += adjustedDM * pFraction
+                    totAdjustedK += adjustedDM * kFraction
 
                     'crop production: acres times yield
-                    FPi160 = TS * QV * QW
-                    FPi_IRT += FPi160
+                    harvestedDM = acres * yieldTons * dmFraction
+                    totHarvestedDM += harvestedDM
                     'for forage only capture forage
-                    If SM = "forage" Then FPi_forageIRT += FPi160
-                    FPi_IRTN += FPi160 * SH / 6.25F
-                    FPi_IRTP += FPi160 * SI
-                    FPi_IRTK += FPi160 * SJ
+                    If feedType = "forage" Then totHarvestedForageDM += harvestedDM
+                    totHarvestedN += harvestedDM * cpFraction / 6.25F
+                    totHarvestedP += harvestedDM * pFraction
+                    totHarvestedK += harvestedDM * kFraction
                 End If
 
                 'leguminous fixation
-                If CP > 0 Then
-                    If CP > 90 Then
+                If legumePct > 0 Then
+                    If legumePct > 90 Then
                         NfixationFactor = 0.6F
                     Else
                         NfixationFactor = 0.36F
                     End If
                     ' Fixation uses factor 0.6 when the legume share is above 90 and 0.36 for any
                     ' smaller positive share, so exactly 90 gets 0.36. N tons = factor × acres ×
-                    ' yield × CP fraction × QW / 6.25. For example, 0.6 × 20 acres × 4 t/a × 0.20
-                    ' × 1 / 6.25 = 1.536 tons.
-                    FPi_Fixation += NfixationFactor * TS * QV * SH * QW / 6.25F
+                    ' yield × CP fraction × dmFraction / 6.25. For example, 0.6 × 20 acres × 4 t/a
+                    ' × 0.20 × 1 / 6.25 = 1.536 tons.
+                    legumeNFixation += NfixationFactor * acres * yieldTons * cpFraction * dmFraction / 6.25F
                 End If
             Next
 
             'FPF data
-            _data.Add("FPF DM tons", WH157tm - totalCropDMTons)
-            _data.Add("FPF DM forage", WH158tm - totalCropDMForageTons)
-            _data.Add("FPF N", WH159tm - NEC)
-            _data.Add("FPF P", FPiP - NECM)
-            _data.Add("FPF K", FPiK - NECxx)
+            _data.Add("FPF DM tons", totAdjustedDM - totalCropDMTons)
+            _data.Add("FPF DM forage", totAdjustedForageDM - totalCropDMForageTons)
+            _data.Add("FPF N", totAdjustedN - totCropExportN)
+            _data.Add("FPF P", totAdjustedP - totCropExportP)
+            _data.Add("FPF K", totAdjustedK - totCropExportK)
             'crops Prod data
-            _data.Add("Crop Production DM tons", FPi_IRT)
-            _data.Add("Crop Production DM forage tons", FPi_forageIRT)
-            _data.Add("Crop Production N tons", FPi_IRTN)
-            _data.Add("Crop Production P tons", FPi_IRTP)
-            _data.Add("Crop Production K tons", FPi_IRTK)
+            _data.Add("Crop Production DM tons", totHarvestedDM)
+            _data.Add("Crop Production DM forage tons", totHarvestedForageDM)
+            _data.Add("Crop Production N tons", totHarvestedN)
+            _data.Add("Crop Production P tons", totHarvestedP)
+            _data.Add("Crop Production K tons", totHarvestedK)
             ' Adjusted total Prod Data
-            _data.Add("FPC adj inv DM tons", WH157tm)
-            _data.Add("FPC adj inv DM forage tons", WH158tm)
-            _data.Add("FPC adj inv N", WH159tm)
-            _data.Add("FPC adj inv P", FPiP)
-            _data.Add("FPC adj inv K", FPiK)
+            _data.Add("FPC adj inv DM tons", totAdjustedDM)
+            _data.Add("FPC adj inv DM forage tons", totAdjustedForageDM)
+            _data.Add("FPC adj inv N", totAdjustedN)
+            _data.Add("FPC adj inv P", totAdjustedP)
+            _data.Add("FPC adj inv K", totAdjustedK)
         Else
             'FPF data
             _data.Add("FPF DM tons", MissingFloat)
@@ -1471,13 +1470,13 @@ Partial Public Module ReportGenerator
         End If
 
         'Feed Purchases and farm production are combined for the summary.
-        If WH157tm > 0.0 Or totFeedDM > 0 Then
+        If totAdjustedDM > 0.0 Or totFeedDM > 0 Then
 
-            _data.Add("All feeds DM tons", WH157tm - totalCropDMTons + totFeedDM)
-            _data.Add("All feeds DM forage", WH158tm - totalCropDMForageTons + totforDM)
-            _data.Add("All feeds N", WH159tm - NEC + totFeedN)
-            _data.Add("All feeds P", FPiP - NECM + totFeedP)
-            _data.Add("All feeds K", FPiK - NECxx + totFeedK)
+            _data.Add("All feeds DM tons", totAdjustedDM - totalCropDMTons + totFeedDM)
+            _data.Add("All feeds DM forage", totAdjustedForageDM - totalCropDMForageTons + totforDM)
+            _data.Add("All feeds N", totAdjustedN - totCropExportN + totFeedN)
+            _data.Add("All feeds P", totAdjustedP - totCropExportP + totFeedP)
+            _data.Add("All feeds K", totAdjustedK - totCropExportK + totFeedK)
         Else
             _data.Add("All feeds DM tons", MissingFloat)
             _data.Add("All feeds DM forage", MissingFloat)
@@ -1486,33 +1485,24 @@ Partial Public Module ReportGenerator
             _data.Add("All feeds K", MissingFloat)
         End If
 
-        Dim totalfeeddm, perpurchasedfeed As Single
+        Dim totalfeeddm As Single
         ' The denominator is farm-fed DM plus purchased DM, and each share below is a fraction,
         ' not times 100. For example, 800 tons produced, 200 bought and 0 sold give 1,000, so
         ' Purchased Feed% is 0.2.
-        totalfeeddm = WH157tm + totFeedDM - totalCropDMTons
-        perpurchasedfeed = totFeedDM / totalfeeddm
-        _data.Add("Purchased Feed%", perpurchasedfeed)
-        perpurchasedfeed = totforDM / totalfeeddm
-        _data.Add("Purchased Forage%", perpurchasedfeed)
+        totalfeeddm = totAdjustedDM + totFeedDM - totalCropDMTons
+        _data.Add("Purchased Feed%", totFeedDM / totalfeeddm)
+        _data.Add("Purchased Forage%", totforDM / totalfeeddm)
 
         ' Purchased grain is whatever purchased DM was not typed forage.
-        perpurchasedfeed = (totFeedDM - totforDM) / totalfeeddm
-        _data.Add("Purchased Grain%", perpurchasedfeed)
-        perpurchasedfeed = (WH157tm - totalCropDMTons) / totalfeeddm
-        _data.Add("Farm produced feed%", perpurchasedfeed)
-        perpurchasedfeed = (WH158tm - totalCropDMForageTons) / totalfeeddm
-        _data.Add("Farm produced forage%", perpurchasedfeed)
-        perpurchasedfeed = (WH157tm - totalCropDMTons - WH158tm + totalCropDMForageTons) / totalfeeddm
-        _data.Add("Farm produced grain%", perpurchasedfeed)
+        _data.Add("Purchased Grain%", (totFeedDM - totforDM) / totalfeeddm)
+        _data.Add("Farm produced feed%", (totAdjustedDM - totalCropDMTons) / totalfeeddm)
+        _data.Add("Farm produced forage%", (totAdjustedForageDM - totalCropDMForageTons) / totalfeeddm)
+        _data.Add("Farm produced grain%", (totAdjustedDM - totalCropDMTons - totAdjustedForageDM + totalCropDMForageTons) / totalfeeddm)
 
         If animalunits > 0 Then
-            perpurchasedfeed = NFimp17 * tonsToLbs / animalunits
-            _data.Add("Lbs Remaining per au N", perpurchasedfeed)
-            perpurchasedfeed = NtotR17 * tonsToLbs / animalunits
-            _data.Add("Lbs Remaining per au P", perpurchasedfeed)
-            perpurchasedfeed = NFer17 * tonsToLbs / animalunits
-            _data.Add("Lbs Remaining per au K", perpurchasedfeed)
+            _data.Add("Lbs Remaining per au N", remainingN * tonsToLbs / animalunits)
+            _data.Add("Lbs Remaining per au P", remainingP * tonsToLbs / animalunits)
+            _data.Add("Lbs Remaining per au K", remainingK * tonsToLbs / animalunits)
         Else
             _data.Add("Lbs Remaining per au N", MissingFloat)
             _data.Add("Lbs Remaining per au P", MissingFloat)
@@ -1522,60 +1512,43 @@ Partial Public Module ReportGenerator
         ' With no milking cows these per-cow values are 0, while TotalNremainCow below uses
         ' MissingFloat.
         If milkingNumber > 0 Then
-            perpurchasedfeed = NFimp17 * tonsToLbs / milkingNumber
-            _data.Add("Lbs Remaining per cow N", perpurchasedfeed)
-            perpurchasedfeed = NtotR17 * tonsToLbs / milkingNumber
-            _data.Add("Lbs Remaining per cow P", perpurchasedfeed)
-            perpurchasedfeed = NFer17 * tonsToLbs / milkingNumber
-            _data.Add("Lbs Remaining per cow K", perpurchasedfeed)
+            _data.Add("Lbs Remaining per cow N", remainingN * tonsToLbs / milkingNumber)
+            _data.Add("Lbs Remaining per cow P", remainingP * tonsToLbs / milkingNumber)
+            _data.Add("Lbs Remaining per cow K", remainingK * tonsToLbs / milkingNumber)
         Else
-            perpurchasedfeed = 0.0
-            _data.Add("Lbs Remaining per cow N", perpurchasedfeed)
-            _data.Add("Lbs Remaining per cow P", perpurchasedfeed)
-            _data.Add("Lbs Remaining per cow K", perpurchasedfeed)
+            _data.Add("Lbs Remaining per cow N", 0.0F)
+            _data.Add("Lbs Remaining per cow P", 0.0F)
+            _data.Add("Lbs Remaining per cow K", 0.0F)
         End If
 
         ' These three are multiplied by 100, unlike the share keys, which hold fractions. For
         ' example, 40 tons N imported and 30 exported leave 10, which gives 25.
-        perpurchasedfeed = NFimp17 / totalImportN * 100
-        _data.Add("% N remaining", perpurchasedfeed)
-        perpurchasedfeed = NtotR17 / totalImportP * 100
-        _data.Add("% P remaining", perpurchasedfeed)
-        perpurchasedfeed = NFer17 / totalImportK * 100
-        _data.Add("% K remaining", perpurchasedfeed)
+        _data.Add("% N remaining", remainingN / totalImportN * 100)
+        _data.Add("% P remaining", remainingP / totalImportP * 100)
+        _data.Add("% K remaining", remainingK / totalImportK * 100)
 
         If milklbs > 0 Then
             ' Dividing pounds of milk by 100 gives hundredweight, so 2,000,000 lbs of milk is
             ' 20,000 cwt. Every value in this block is tons × tonsToLbs / cwt.
-            perpurchasedfeed = totalImportN * tonsToLbs / (milklbs / 100)
-            _data.Add("Lbs Imported  per cwt milk  N", perpurchasedfeed)
-            perpurchasedfeed = totalImportP * tonsToLbs / (milklbs / 100)
-            _data.Add("Lbs Imported  per cwt milk P", perpurchasedfeed)
-            perpurchasedfeed = totalImportK * tonsToLbs / (milklbs / 100)
-            _data.Add("Lbs Imported  per cwt milk K", perpurchasedfeed)
-            perpurchasedfeed = totalExportN * tonsToLbs / (milklbs / 100)
-            _data.Add("Lbs Exported  per cwt milk  N", perpurchasedfeed)
-            perpurchasedfeed = totalExportP * tonsToLbs / (milklbs / 100)
-            _data.Add("Lbs Exported  per cwt milk P", perpurchasedfeed)
-            perpurchasedfeed = totalExportK * tonsToLbs / (milklbs / 100)
-            _data.Add("Lbs Exported  per cwt milk K", perpurchasedfeed)
-            perpurchasedfeed = NFimp17 * tonsToLbs / (milklbs / 100)
-            _data.Add("Lbs Remaining  per cwt milk  N", perpurchasedfeed)
-            perpurchasedfeed = NtotR17 * tonsToLbs / (milklbs / 100)
-            _data.Add("Lbs Remaining  per cwt milk P", perpurchasedfeed)
-            perpurchasedfeed = NFer17 * tonsToLbs / (milklbs / 100)
-            _data.Add("Lbs Remaining  per cwt milk K", perpurchasedfeed)
+            _data.Add("Lbs Imported  per cwt milk  N", totalImportN * tonsToLbs / (milklbs / 100))
+            _data.Add("Lbs Imported  per cwt milk P", totalImportP * tonsToLbs / (milklbs / 100))
+            _data.Add("Lbs Imported  per cwt milk K", totalImportK * tonsToLbs / (milklbs / 100))
+            _data.Add("Lbs Exported  per cwt milk  N", totalExportN * tonsToLbs / (milklbs / 100))
+            _data.Add("Lbs Exported  per cwt milk P", totalExportP * tonsToLbs / (milklbs / 100))
+            _data.Add("Lbs Exported  per cwt milk K", totalExportK * tonsToLbs / (milklbs / 100))
+            _data.Add("Lbs Remaining  per cwt milk  N", remainingN * tonsToLbs / (milklbs / 100))
+            _data.Add("Lbs Remaining  per cwt milk P", remainingP * tonsToLbs / (milklbs / 100))
+            _data.Add("Lbs Remaining  per cwt milk K", remainingK * tonsToLbs / (milklbs / 100))
         Else
-            perpurchasedfeed = 0.0
-            _data.Add("Lbs Imported  per cwt milk  N", perpurchasedfeed)
-            _data.Add("Lbs Imported  per cwt milk P", perpurchasedfeed)
-            _data.Add("Lbs Imported  per cwt milk K", perpurchasedfeed)
-            _data.Add("Lbs Exported  per cwt milk  N", perpurchasedfeed)
-            _data.Add("Lbs Exported  per cwt milk P", perpurchasedfeed)
-            _data.Add("Lbs Exported  per cwt milk K", perpurchasedfeed)
-            _data.Add("Lbs Remaining  per cwt milk  N", perpurchasedfeed)
-            _data.Add("Lbs Remaining  per cwt milk P", perpurchasedfeed)
-            _data.Add("Lbs Remaining  per cwt milk K", perpurchasedfeed)
+            _data.Add("Lbs Imported  per cwt milk  N", 0.0F)
+            _data.Add("Lbs Imported  per cwt milk P", 0.0F)
+            _data.Add("Lbs Imported  per cwt milk K", 0.0F)
+            _data.Add("Lbs Exported  per cwt milk  N", 0.0F)
+            _data.Add("Lbs Exported  per cwt milk P", 0.0F)
+            _data.Add("Lbs Exported  per cwt milk K", 0.0F)
+            _data.Add("Lbs Remaining  per cwt milk  N", 0.0F)
+            _data.Add("Lbs Remaining  per cwt milk P", 0.0F)
+            _data.Add("Lbs Remaining  per cwt milk K", 0.0F)
         End If
 
         'leguminous_n_fixation_lbs_per_tillable_acre
@@ -1588,7 +1561,7 @@ Partial Public Module ReportGenerator
         ' Fixation per tillable acre starts the running per-acre sum. The atmospheric and
         ' remaining parts are added to it below.
         If tillableAcres > 0 Then
-            leguminous_n_fixation_lbs_per_tillable_acre = FPi_Fixation * tonsToLbs / tillableAcres
+            leguminous_n_fixation_lbs_per_tillable_acre = legumeNFixation * tonsToLbs / tillableAcres
             total_unaccounted_for_N_lbs_per_tillable_acre = leguminous_n_fixation_lbs_per_tillable_acre
         End If
 
@@ -1605,19 +1578,19 @@ Partial Public Module ReportGenerator
         End If
 
         'other N: atmospheric plus leguminous fixation
-        tot_other_N_tons = atmospheric_N_fixation_tons + FPi_Fixation
+        tot_other_N_tons = atmospheric_N_fixation_tons + legumeNFixation
         _data.Add("TotOtherNTon", tot_other_N_tons)
         _data.Add("TotOtherNlbsa", total_unaccounted_for_N_lbs_per_tillable_acre)
 
         ' Unaccounted N is atmospheric N plus leguminous fixation plus the N left from imports
         ' minus exports.
-        total_unaccounted_for_N_tons = tot_other_N_tons + NFimp17
+        total_unaccounted_for_N_tons = tot_other_N_tons + remainingN
         _data.Add("TotalNremainTons", total_unaccounted_for_N_tons)
         If tillableAcres > 0 Then
             ' The per-acre running sum now holds three parts: fixation, atmospheric N and N
             ' remaining. With no tillable acres none of them is added, and the key gets
             ' MissingFloat.
-            total_unaccounted_for_N_lbs_per_tillable_acre += NFimp17 * tonsToLbs / tillableAcres
+            total_unaccounted_for_N_lbs_per_tillable_acre += remainingN * tonsToLbs / tillableAcres
             _data.Add("TotalNremainlbsa", total_unaccounted_for_N_lbs_per_tillable_acre)
         Else
             _data.Add("TotalNremainlbsa", MissingFloat)
@@ -1644,22 +1617,22 @@ Partial Public Module ReportGenerator
         TotalNRemainPercent = total_unaccounted_for_N_tons / (totalImportN + tot_other_N_tons)
         _data.Add("%TotalNremain", TotalNRemainPercent)
 
-        If FPi_Fixation > 0 Then
-            N_fix_as_percentofNimports = FPi_Fixation / (totalImportN + tot_other_N_tons)
+        If legumeNFixation > 0 Then
+            N_fix_as_percentofNimports = legumeNFixation / (totalImportN + tot_other_N_tons)
         Else
             N_fix_as_percentofNimports = MissingFloat
         End If
         _data.Add("%N from N fixation", N_fix_as_percentofNimports)
 
         'Set leguminous_N_fixation (same as N_fixation)
-        _data.Add("Imports Nfixation tons", FPi_Fixation)
+        _data.Add("Imports Nfixation tons", legumeNFixation)
         If manureAcres > 0 Then
-            _data.Add("Imports Nfixation lbs manure acre", FPi_Fixation * tonsToLbs / manureAcres)
+            _data.Add("Imports Nfixation lbs manure acre", legumeNFixation * tonsToLbs / manureAcres)
         Else
             _data.Add("Imports Nfixation lbs manure acre", MissingFloat)
         End If
         If tillableAcres > 0 Then
-            atmos_ferts = FPi_Fixation * tonsToLbs / tillableAcres
+            atmos_ferts = legumeNFixation * tonsToLbs / tillableAcres
         Else
             atmos_ferts = MissingFloat
         End If
