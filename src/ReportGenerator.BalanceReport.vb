@@ -73,7 +73,7 @@ Partial Public Module ReportGenerator
         Dim CropsProduced, TotalHarvestedDM, ForageHarvestedDM, TotalProductionDM As Single
         Dim TotalN, TotalP, TotalK As Single
 
-        Dim TotalAU As Double
+        Dim TotalLiveWeight As Double
 
         Dim Nums As Single
         Dim feedtype As String
@@ -898,14 +898,14 @@ Partial Public Module ReportGenerator
         End If
 
         ' Now get animal units from total live weight
-        TotalAU = MilkingNumber * MilkingWeight + Heifers0Number * Heifers0Weight + Heifers1Number * Heifers1Weight + HeifersNumber * HeifersWeight + BullsNumber * BullsWeight + OtherNumber * OtherWeight + Animal1Number * Animal1Weight + Animal2Number * Animal2Weight + Animal3Number * Animal3Weight
+        TotalLiveWeight = MilkingNumber * MilkingWeight + Heifers0Number * Heifers0Weight + Heifers1Number * Heifers1Weight + HeifersNumber * HeifersWeight + BullsNumber * BullsWeight + OtherNumber * OtherWeight + Animal1Number * Animal1Weight + Animal2Number * Animal2Weight + Animal3Number * Animal3Weight
 
-        ' Number and weight are both Integer, so TotalAU above is summed as Integer before
+        ' Number and weight are both Integer, so TotalLiveWeight above is summed as Integer before
         ' widening to Double. A herd whose total live weight passes Integer.MaxValue raises
         ' OverflowException. Animal units are live weight over 1000: 100 cows at 1400 plus 50
         ' heifers at 800 gives 180000, shown as 180.
-        If TotalAU > 0 Then
-            AnimalUnits = TotalAU / 1000
+        If TotalLiveWeight > 0 Then
+            AnimalUnits = TotalLiveWeight / 1000
             rpt.Replace("_AU", AnimalUnits.ToString("0"))
         Else
             AnimalUnits = 0
@@ -962,9 +962,9 @@ Partial Public Module ReportGenerator
         End If
 
         ' Land under legume production
-        Dim MaxPctLegume As Single
+        Dim MaxLegumeAcres As Single
         Dim FarmCropLegumeAcres As Single
-        MaxPctLegume = 0
+        MaxLegumeAcres = 0
         FarmCropLegumeAcres = 0.0
 
         ' Retrieve and process crop production data for the legume target value
@@ -973,8 +973,8 @@ Partial Public Module ReportGenerator
                 ' keep the largest legume acreage
                 If CInt(dRow("% Legume")) > 0 Then
                     FarmCropLegumeAcres = dRow("Acres")
-                    If FarmCropLegumeAcres > MaxPctLegume Then
-                        MaxPctLegume = FarmCropLegumeAcres
+                    If FarmCropLegumeAcres > MaxLegumeAcres Then
+                        MaxLegumeAcres = FarmCropLegumeAcres
                     End If
                 End If
 
@@ -982,7 +982,7 @@ Partial Public Module ReportGenerator
         End With
         ' The legume acres shown come from FarmCropProduction only; the value read from
         ' ContactInformation is replaced here.
-        LegumeAcres = CSng(MaxPctLegume)
+        LegumeAcres = MaxLegumeAcres
         rpt.Replace("_LegumeAcres", LegumeAcres.ToString("0"))
 
         ' Milk per manure acre
@@ -1086,38 +1086,38 @@ Partial Public Module ReportGenerator
                         ' gives a negative row that lowers every total.
                         tempSingle = CropsProduced * HarvestYield + BegInventory - EndInventory
                         ' Sum as totals
-                        TotalHarvestedDM += CSng(tempSingle)
+                        TotalHarvestedDM += tempSingle
 
                         If feedtype = "forage" Then
-                            ForageHarvestedDM += CSng(tempSingle)
+                            ForageHarvestedDM += tempSingle
                         End If
 
                         ' LBS Nitrogen 
-                        TotalN += CSng(tempSingle) * CP / 6.25F
+                        TotalN += tempSingle * CP / 6.25F
 
                         'LBS Phosphorus 
-                        TotalP += CSng(tempSingle) * P
+                        TotalP += tempSingle * P
 
                         'LBS Potassium 
-                        TotalK += CSng(tempSingle) * K
+                        TotalK += tempSingle * K
                     Else
                         ' otherwise calculate it for wet crops
                         tempSingle = CropsProduced * HarvestYield * PercentDryMatter + BegInventory * PercentDryMatter - EndInventory * PercentDryMatter
                         ' Sum as totals
-                        TotalHarvestedDM += CSng(tempSingle)
+                        TotalHarvestedDM += tempSingle
 
                         If feedtype = "forage" Then
-                            ForageHarvestedDM += CSng(tempSingle)
+                            ForageHarvestedDM += tempSingle
                         End If
 
                         ' LBS Nitrogen 
-                        TotalN += CSng(tempSingle) * CP / 6.25F
+                        TotalN += tempSingle * CP / 6.25F
 
                         'LBS Phosphorus
-                        TotalP += CSng(tempSingle) * P
+                        TotalP += tempSingle * P
 
                         'LBS Potassium 
-                        TotalK += CSng(tempSingle) * K
+                        TotalK += tempSingle * K
                     End If
 
                     ' legume N credit, only for crops with legume content
