@@ -19,7 +19,7 @@ Partial Public Module ReportGenerator
                 sPath &= "\AnimalsExportColumns.xml"
         End Select
         Dim comboBoxSource As String = String.Empty
-        Dim XElemens As New Dictionary(Of Integer, String)
+        Dim animalTypes As New Dictionary(Of Integer, String)
         If Not String.IsNullOrEmpty(sPath) Then
             Dim xmlDocument As New XmlDocument
             xmlDocument.Load(sPath)
@@ -49,12 +49,12 @@ Partial Public Module ReportGenerator
                 ' pipe adds an empty last entry.
                 Dim listItems() As String = comboBoxSource.Split("|"c)
                 For Each listItem As String In listItems
-                    XElemens.Add(counter, listItem)
+                    animalTypes.Add(counter, listItem)
                     counter += 1
                 Next
             End If
         End If
-        Return XElemens
+        Return animalTypes
     End Function
     ''' <summary>
     ''' Returns the N, P and K columns, read by position 3, 4 and 5, for an animal type at a given
@@ -362,11 +362,11 @@ Partial Public Module ReportGenerator
             rawTables = Nothing
         End If
         'Milk Sold ********************************************
-        Dim C48 As Object
+        Dim milkCows As Object
         ' CInt turns a Nothing value into 0, so a missing entry skips the milk table. A DBNull
         ' value throws.
-        C48 = _data("Milk Cow#") 'get entered milk cows
-        Dim totalCows As Integer = CInt(C48)
+        milkCows = _data("Milk Cow#") 'get entered milk cows
+        Dim totalCows As Integer = CInt(milkCows)
         ' The check also keeps the per-cow division away from zero, where Single division would
         ' give infinity or NaN instead of an error.
         If totalCows > 0 Then
@@ -379,7 +379,7 @@ Partial Public Module ReportGenerator
             InsertFormattedValue(rawTables, "total milk lbs", "_Pounds_", snum)
             InsertFormattedValue(rawTables, "milk protein", "_Protein_", "#0.0")
             total = CSng(_data("total milk lbs"))
-            cows = CSng(C48)
+            cows = CSng(milkCows)
             ' For example, 2,000,000 lbs and 100 cows give 20,000, shown as "20,000".
             perCow = total / cows
             rawTables.Replace("_PerCow_", perCow.ToString(snum))
@@ -507,8 +507,8 @@ Partial Public Module ReportGenerator
                 Dim boolValue As Boolean = CBool(value)
                 sb.Replace(htmlName, boolValue.ToString)
             ElseIf TypeOf (value) Is Single Then
-                Dim intValue As Single = CSng(value)
-                sb.Replace(htmlName, intValue.ToString(outFormat))
+                Dim singleValue As Single = CSng(value)
+                sb.Replace(htmlName, singleValue.ToString(outFormat))
             End If
         Else
             sb.Replace(htmlName, "&nbsp;")
