@@ -18,14 +18,14 @@ Partial Public Module ReportGenerator
     Function BuildDistributionReport(ByRef ds As DataSet, ByVal DataPath As String) As String
 
         ' Open the file and read it back.
-        Dim fsCropN As New FileStream(Application.StartupPath + "\distributionreportfiltered.htm", FileMode.Open, FileAccess.Read, FileShare.Read)
+        Dim templateFile As New FileStream(Application.StartupPath + "\distributionreportfiltered.htm", FileMode.Open, FileAccess.Read, FileShare.Read)
         ' The template is read from the application's startup folder as UTF-8; opening it throws
         ' if the file is not there.
-        Dim srCropN As New StreamReader(fsCropN, Encoding.UTF8)
+        Dim templateReader As New StreamReader(templateFile, Encoding.UTF8)
 
-        Dim text As String = srCropN.ReadToEnd()
-        srCropN.Close()
-        fsCropN.Close()
+        Dim text As String = templateReader.ReadToEnd()
+        templateReader.Close()
+        templateFile.Close()
 
         Dim report As New StringBuilder(text)
 
@@ -263,21 +263,21 @@ Partial Public Module ReportGenerator
     Function BuildItemizedPerCentReport(ByRef ds As DataSet, ByVal DataPath As String) As String
 
         ' Open the file and read it back.
-        Dim fsCropN As New FileStream(Application.StartupPath + "\itemizedreportfiltered.htm", FileMode.Open, FileAccess.Read, FileShare.Read)
-        Dim srCropN As New StreamReader(fsCropN, Encoding.UTF8)
+        Dim templateFile As New FileStream(Application.StartupPath + "\itemizedreportfiltered.htm", FileMode.Open, FileAccess.Read, FileShare.Read)
+        Dim templateReader As New StreamReader(templateFile, Encoding.UTF8)
 
-        Dim text As String = srCropN.ReadToEnd()
-        srCropN.Close()
-        fsCropN.Close()
+        Dim text As String = templateReader.ReadToEnd()
+        templateReader.Close()
+        templateFile.Close()
 
         ' The row template holds the _Item_, _N_, _P_ and _K_ placeholders and is copied and
         ' filled once per item.
-        fsCropN = New FileStream(Application.StartupPath + "\ItemizedPC_Row.txt", FileMode.Open, FileAccess.Read, FileShare.Read)
-        srCropN = New StreamReader(fsCropN, Encoding.UTF8)
+        templateFile = New FileStream(Application.StartupPath + "\ItemizedPC_Row.txt", FileMode.Open, FileAccess.Read, FileShare.Read)
+        templateReader = New StreamReader(templateFile, Encoding.UTF8)
 
-        Dim rowText = srCropN.ReadToEnd
-        srCropN.Close()
-        fsCropN.Close()
+        Dim rowText = templateReader.ReadToEnd
+        templateReader.Close()
+        templateFile.Close()
 
         Dim report As New StringBuilder(text)
         Dim rowReport As String
@@ -547,19 +547,19 @@ Partial Public Module ReportGenerator
         Dim totalN, totalP, totalK, theValue As Single
 
         ' Open the file and read it back.
-        Dim fsCropN As New FileStream(Application.StartupPath + "\itemizedlbsreportfiltered.htm", FileMode.Open, FileAccess.Read, FileShare.Read)
-        Dim srCropN As New StreamReader(fsCropN, Encoding.UTF8)
+        Dim templateFile As New FileStream(Application.StartupPath + "\itemizedlbsreportfiltered.htm", FileMode.Open, FileAccess.Read, FileShare.Read)
+        Dim templateReader As New StreamReader(templateFile, Encoding.UTF8)
 
-        Dim text As String = srCropN.ReadToEnd()
-        srCropN.Close()
-        fsCropN.Close()
+        Dim text As String = templateReader.ReadToEnd()
+        templateReader.Close()
+        templateFile.Close()
 
-        fsCropN = New FileStream(Application.StartupPath + "\ItemizedLbs_RowImport.txt", FileMode.Open, FileAccess.Read, FileShare.Read)
-        srCropN = New StreamReader(fsCropN, Encoding.UTF8)
+        templateFile = New FileStream(Application.StartupPath + "\ItemizedLbs_RowImport.txt", FileMode.Open, FileAccess.Read, FileShare.Read)
+        templateReader = New StreamReader(templateFile, Encoding.UTF8)
 
-        Dim rowText = srCropN.ReadToEnd
-        srCropN.Close()
-        fsCropN.Close()
+        Dim rowText = templateReader.ReadToEnd
+        templateReader.Close()
+        templateFile.Close()
 
         Dim report As New StringBuilder(text)
         Dim rowReport As String
@@ -707,12 +707,12 @@ Partial Public Module ReportGenerator
         report.Replace("_Total_Im_K", totalK.ToString("0.0"))
 
         ' new text for the export section
-        fsCropN = New FileStream(Application.StartupPath + "\ItemizedLbs_RowExport.txt", FileMode.Open, FileAccess.Read, FileShare.Read)
-        srCropN = New StreamReader(fsCropN, Encoding.UTF8)
+        templateFile = New FileStream(Application.StartupPath + "\ItemizedLbs_RowExport.txt", FileMode.Open, FileAccess.Read, FileShare.Read)
+        templateReader = New StreamReader(templateFile, Encoding.UTF8)
 
-        rowText = srCropN.ReadToEnd
-        srCropN.Close()
-        fsCropN.Close()
+        rowText = templateReader.ReadToEnd
+        templateReader.Close()
+        templateFile.Close()
 
         ' Build milk export data
         totalN = 0
