@@ -274,11 +274,11 @@ Public Class DataForm
         ' The new-row placeholder cannot be deleted.
         If Not dgv.CurrentRow.IsNewRow Then
             ' Warn user you are going to delete the current row.
-            Dim bln As MsgBoxResult = MsgBox("Are you sure you want to delete this row?", _
+            Dim answer As MsgBoxResult = MsgBox("Are you sure you want to delete this row?", _
                                         MsgBoxStyle.YesNo, "Delete row?")
 
             ' If user selects Yes button, delete the current row and display the result.
-            If bln = MsgBoxResult.Yes Then
+            If answer = MsgBoxResult.Yes Then
                 dgv.Rows.Remove(dgv.CurrentRow)
                 _IsDirty = True
             End If
@@ -309,7 +309,7 @@ Public Class DataForm
         Dim dgChkbox As DataGridViewCheckBoxColumn
         Dim dgRrb As DataGridViewRadioButtonElements.DataGridViewRadioButtonColumn
         Dim cbo As DataGridViewComboBoxColumn
-        Dim dgYN As DataGridViewTextBoxColumn
+        Dim dgText As DataGridViewTextBoxColumn
 
         ' Each FormColumns entry adds exactly one grid column, in order, so a grid column index is
         ' also the FormColumns index. ParseCell, ValidateCell, LoadColumnValues, the list box copy
@@ -327,7 +327,7 @@ Public Class DataForm
                     dgRrb = New DataGridViewRadioButtonElements.DataGridViewRadioButtonColumn
                     _RBList = New List(Of String)
                     ' Radio button choices come from DataList separated by "|".
-                    _RBList.AddRange(def.DataList.Split(CChar("|")))
+                    _RBList.AddRange(def.DataList.Split("|"c))
                     dgRrb.DataSource = _RBList
                     dgRrb.MaxDisplayedItems = 3
                     dgRrb.ValueType = GetType(String)
@@ -336,13 +336,13 @@ Public Class DataForm
                 Case Is = "combo"
                     cbo = New DataGridViewComboBoxColumn
                     cbo.MaxDropDownItems = 3
-                    cbo.Items.AddRange(def.DataList.Split(CChar("|")))
+                    cbo.Items.AddRange(def.DataList.Split("|"c))
                     dgv.Columns.Add(cbo)
                     dgv.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCellsExceptHeaders
                 Case Else  'text and numerics
-                    dgYN = New DataGridViewTextBoxColumn
-                    dgYN.ValueType = GetType(String)
-                    dgv.Columns.Add(dgYN)
+                    dgText = New DataGridViewTextBoxColumn
+                    dgText.ValueType = GetType(String)
+                    dgv.Columns.Add(dgText)
             End Select
 
 
@@ -686,10 +686,10 @@ Public Class DataForm
             End If
 
         Catch ex As Exception ' Did not parse
-            Dim cnt As DataGridViewTextBoxEditingControl = CType(dgv.EditingControl, DataGridViewTextBoxEditingControl)
-            If cnt IsNot Nothing Then
-                cnt.SelectionStart = 0
-                cnt.SelectionLength = cnt.Text.Length
+            Dim editor As DataGridViewTextBoxEditingControl = CType(dgv.EditingControl, DataGridViewTextBoxEditingControl)
+            If editor IsNot Nothing Then
+                editor.SelectionStart = 0
+                editor.SelectionLength = editor.Text.Length
             End If
             sMessage = "Value entered is either blank or not a numeric value. Please enter a numeric value in column " & col.Heading & "."
             If Not _validatingDataSilent Then
@@ -709,13 +709,13 @@ Public Class DataForm
             ' The range check uses the value as entered, not the grid's copy. Min and Max are
             ' shown in the column format.
             str = FormattedValue  'handle original entered value and not by datagrid
-            Dim dblfVal As Single = Single.Parse(str)
+            Dim enteredValue As Single = Single.Parse(str)
 
-            If dblfVal < col.Min Or dblfVal > col.Max Then
-                Dim cnt As DataGridViewTextBoxEditingControl = CType(dgv.EditingControl, DataGridViewTextBoxEditingControl)
-                If cnt IsNot Nothing Then
-                    cnt.SelectionStart = 0
-                    cnt.SelectionLength = cnt.Text.Length
+            If enteredValue < col.Min Or enteredValue > col.Max Then
+                Dim editor As DataGridViewTextBoxEditingControl = CType(dgv.EditingControl, DataGridViewTextBoxEditingControl)
+                If editor IsNot Nothing Then
+                    editor.SelectionStart = 0
+                    editor.SelectionLength = editor.Text.Length
                 End If
 
                 sMessage = "Entered value must be between " _
@@ -763,7 +763,7 @@ Public Class DataForm
         'Beware, the column used must contain data
         Dim FormulaParser As Evaluator
         Dim ValidatorParser As Evaluator
-        Dim vari As Integer
+        Dim refColumn As Integer
         Dim columnValues As New ColumnData
         Dim varName() As String
         Dim errstr As String 'error string
@@ -782,7 +782,7 @@ Public Class DataForm
                 ' slot keeps what LoadColumnValues put there.
                 columnValues.ValueArray.SetValue(CDbl(_MatureCows), 20)
             Catch
-                columnValues.ValueArray.SetValue(CDbl(0), 20)
+                columnValues.ValueArray.SetValue(0.0, 20)
             End Try
 
         End If
@@ -810,11 +810,11 @@ Public Class DataForm
             ' Text before the first column reference, such as a function name, leaves no number.
             If varName(k).Length = 0 Then Continue For
             Try
-                vari = Integer.Parse(varName(k))
+                refColumn = Integer.Parse(varName(k))
 
                 ' An empty cell holds Nothing, so ToString throws here. The Catch below reports it
                 ' with the same message as the empty-string branch.
-                str = dgv.Item(vari, RowIndex).Value.ToString
+                str = dgv.Item(refColumn, RowIndex).Value.ToString
 
                 If str Is Nothing OrElse String.IsNullOrEmpty(str) Then
                     errstr = "Column " & ColumnIndex + 1 & " (" & dgv.Columns(ColumnIndex).HeaderText & ") requires data to be entered in other columns. Formula is " & cd.FormulaString & ". Please enter all data."
@@ -829,7 +829,7 @@ Public Class DataForm
                     ' same error in a loop. It is reset on Shown, UserAddedRow, a list box
                     ' double-click and each row in LoadDataOnForm.
                     _Redirected = True
-                    dgv.CurrentCell = dgv.Item(vari, RowIndex)
+                    dgv.CurrentCell = dgv.Item(refColumn, RowIndex)
 
                     Return False
                 End If
@@ -841,7 +841,7 @@ Public Class DataForm
                     AddErrorMessage(errstr)
                 End If
                 _Redirected = True
-                dgv.CurrentCell = dgv.Item(vari, RowIndex)
+                dgv.CurrentCell = dgv.Item(refColumn, RowIndex)
 
                 Return False
             End Try
@@ -1010,7 +1010,7 @@ Public Class DataForm
             Try
                 colval.ValueArray.SetValue(CDbl(dgv.Item(col.Index, row).Value), col.Index)
             Catch
-                colval.ValueArray.SetValue(CDbl(0), col.Index)
+                colval.ValueArray.SetValue(0.0, col.Index)
             End Try
 
         Next
@@ -1101,7 +1101,6 @@ Public Class DataForm
     End Sub
 
     Private Sub dgv_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dgv.RowHeaderMouseClick
-        Dim DataValue As Integer = e.ColumnIndex
         _RowHeaderClick = True
         ' This is the only place that enables Delete. Entering any cell disables it again.
         If _AllowAdd Then ToolStripButtonDeleteRow.Enabled = True
@@ -1345,13 +1344,12 @@ Public Class DataForm
     End Sub
 
     Public Function ValidateData(ByRef errorMessages As String) As Boolean
-        Dim iI As Integer = dgv.Rows.Count
         Dim blRetVal As Boolean = True
 
         message = String.Empty
         _OverrideDeclined = False
 
-        If iI = 0 Then
+        If dgv.Rows.Count = 0 Then
             Return True
         End If
 
