@@ -2,12 +2,6 @@ Imports System.IO
 
 Partial Public Module ReportGenerator
 
-
-#Region " Private Fields "
-
-
-#End Region
-
     ''' <summary>
     ''' Adds columns from the definition file to the "Access" table, then adds one row built from
     ''' _data. Returns False only when the file is missing or its first line is empty.
@@ -24,21 +18,20 @@ Partial Public Module ReportGenerator
             Return False
         End If
 
-        Dim cn As StreamReader
+        Dim reader As StreamReader
         Dim ln As String
         Dim i As Integer
         Dim key As String
         Dim dataType As String
 
         Dim tab As DataTable = ds.Tables("Access")
-        Dim col As DataColumn
 
-        cn = New StreamReader(Application.StartupPath + "\accessExportColumns.txt")
+        reader = New StreamReader(Application.StartupPath + "\accessExportColumns.txt")
 
         ' Load table schema according to the accessExportColumns.txt file.
-        ln = cn.ReadLine()
+        ln = reader.ReadLine()
         If String.IsNullOrEmpty(ln) Then
-            cn.Close()
+            reader.Close()
             MsgBox("Access database column definition file is empty or incorrectly formatted.", MsgBoxStyle.Critical, "Export Error")
             Return False
         End If
@@ -73,16 +66,16 @@ Partial Public Module ReportGenerator
 
             ' Add throws on a name already in the table, so the table must start without these
             ' columns and each name may appear once in the file.
-            col = tab.Columns.Add(key, tp)
-            If cn.EndOfStream Then Exit Do
-            ln = cn.ReadLine
+            tab.Columns.Add(key, tp)
+            If reader.EndOfStream Then Exit Do
+            ln = reader.ReadLine
 
         Loop
 
-        cn.Close()
+        reader.Close()
 
         ' Now load the row of data.
-        cn = New StreamReader(Application.StartupPath + "\accessExportColumns.txt")
+        reader = New StreamReader(Application.StartupPath + "\accessExportColumns.txt")
 
         ' The row must be created after the schema pass, because it takes the columns the table
         ' holds at this moment.
@@ -93,7 +86,7 @@ Partial Public Module ReportGenerator
         Dim doubleVal As Double
         Dim floatVal As Single
 
-        ln = cn.ReadLine()
+        ln = reader.ReadLine()
         Do
 
             i = ln.IndexOf("|"c)
@@ -122,8 +115,8 @@ Partial Public Module ReportGenerator
                     row(key) = _data(key)
             End Select
 
-            If cn.EndOfStream Then Exit Do
-            ln = cn.ReadLine
+            If reader.EndOfStream Then Exit Do
+            ln = reader.ReadLine
 
         Loop
 
@@ -131,7 +124,7 @@ Partial Public Module ReportGenerator
         ' Commits the row, so its state becomes Unchanged.
         tab.AcceptChanges()
 
-        cn.Close()
+        reader.Close()
 
         Return True
 

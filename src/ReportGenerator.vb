@@ -42,8 +42,6 @@ Partial Public Module ReportGenerator
     Private Const MissingInt As Integer = -99999
     Private Const missingvalue2 As String = "-&nbsp;"
 
-    Private tr As New System.Text.StringBuilder("")
-
 #End Region
 
     ''' <summary>
