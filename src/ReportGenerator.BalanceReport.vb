@@ -41,7 +41,7 @@ Partial Public Module ReportGenerator
         Dim tempSingle As Single
 
         ' variables for FarmInfo Table
-        Dim CropAcres, ManureAcres, TillageAcres As Single
+        Dim CropAcres, ManureAcres, TotalFarmAcres As Single
         Dim AnimalUnits As Single
         Dim LegumeAcres As Single
         Dim Animal3Weight, Animal3Number As Integer
@@ -70,7 +70,7 @@ Partial Public Module ReportGenerator
         Dim CropsGrown As Boolean
 
         ' crop product statistics
-        Dim CropsProduced, TotalHarvestedDM, ForageHarvestedDM, TotalProductionDM As Single
+        Dim RowAcres, TotalHarvestedDM, ForageHarvestedDM, TotalProductionDM As Single
         Dim TotalN, TotalP, TotalK As Single
 
         Dim TotalLiveWeight As Double
@@ -122,11 +122,10 @@ Partial Public Module ReportGenerator
 
             .RowFilter = "Item='TotalFarmAcres'"
             If .Count > 0 Then
-                ' TillageAcres comes from the TotalFarmAcres item and feeds only the manure N
-                ' estimate in the nitrogen cycle.
-                TillageAcres = .Item(0)("Value")
+                ' Total farm acres feed only the manure N estimate in the nitrogen cycle.
+                TotalFarmAcres = .Item(0)("Value")
             Else
-                TillageAcres = 0.0F
+                TotalFarmAcres = 0.0F
             End If
 
             .RowFilter = "Item='FarmName'"
@@ -1012,7 +1011,7 @@ Partial Public Module ReportGenerator
         TotalN = 0
         TotalP = 0
         TotalK = 0
-        CropsProduced = 0.0
+        RowAcres = 0.0
         PercentLegume = 0
         TotalHarvestedDM = 0.0
         ForageHarvestedDM = 0.0
@@ -1032,7 +1031,7 @@ Partial Public Module ReportGenerator
                     PercentLegume = dRow("% Legume")
 
                     ' get the acres
-                    CropsProduced = CSng(dRow("Acres"))
+                    RowAcres = CSng(dRow("Acres"))
 
                     ' get % protein
                     CP = CSng(dRow("CP (%DM)")) / 100
@@ -1084,7 +1083,7 @@ Partial Public Module ReportGenerator
                         ' Dry entries are taken as already dry matter: 100 acres × 4 t/a + 50
                         ' beginning − 30 ending = 420 tons. An ending inventory above production
                         ' gives a negative row that lowers every total.
-                        tempSingle = CropsProduced * HarvestYield + BegInventory - EndInventory
+                        tempSingle = RowAcres * HarvestYield + BegInventory - EndInventory
                         ' Sum as totals
                         TotalHarvestedDM += tempSingle
 
@@ -1102,7 +1101,7 @@ Partial Public Module ReportGenerator
                         TotalK += tempSingle * K
                     Else
                         ' otherwise calculate it for wet crops
-                        tempSingle = CropsProduced * HarvestYield * PercentDryMatter + BegInventory * PercentDryMatter - EndInventory * PercentDryMatter
+                        tempSingle = RowAcres * HarvestYield * PercentDryMatter + BegInventory * PercentDryMatter - EndInventory * PercentDryMatter
                         ' Sum as totals
                         TotalHarvestedDM += tempSingle
 
@@ -1131,7 +1130,7 @@ Partial Public Module ReportGenerator
                         Else
                             legumeCoefficient = 0.36
                         End If
-                        LegumeN += legumeCoefficient * CropsProduced * HarvestYield * CP * PercentDryMatter / 6.25F
+                        LegumeN += legumeCoefficient * RowAcres * HarvestYield * CP * PercentDryMatter / 6.25F
                     End If
                 Next
             Else
@@ -1345,7 +1344,7 @@ Partial Public Module ReportGenerator
         End If
 
         ' Manure N on tillage acres
-        Nums = (8.0F * TillageAcres) / tonsToLbs
+        Nums = (8.0F * TotalFarmAcres) / tonsToLbs
 
         rpt.Replace("_ONC_3", Nums.ToString("0.00"))
 
