@@ -142,7 +142,7 @@ Partial Public Class ContactForm
         ' The file is read from the application folder; if it is missing or malformed, Load throws
         ' out of the constructor.
         xDoc.Load(Application.StartupPath + "\watersheds-primary.xml")
-        Dim tmpStr As String
+        Dim watershed As String
         Dim objReader As New XmlNodeReader(xDoc)
 
         While objReader.Read
@@ -150,8 +150,8 @@ Partial Public Class ContactForm
                 ' Every element named Watershed at any depth is added in document order,
                 ' duplicates included; one with no name attribute adds Nothing.
                 If (objReader.Name = "Watershed") Then
-                    tmpStr = objReader.GetAttribute("name")
-                    primary.Add(tmpStr)
+                    watershed = objReader.GetAttribute("name")
+                    primary.Add(watershed)
 
                 End If
             End If
@@ -167,8 +167,8 @@ Partial Public Class ContactForm
         While objReader.Read
             If (objReader.NodeType = XmlNodeType.Element) Then     'Parse the Elements out of the XML file
                 If (objReader.Name = "Watershed") Then
-                    tmpStr = objReader.GetAttribute("name")
-                    secondary.Add(tmpStr)
+                    watershed = objReader.GetAttribute("name")
+                    secondary.Add(watershed)
 
                 End If
             End If

@@ -6,7 +6,7 @@ Public Class frmMain
 
         ' Add any initialization after the InitializeComponent() call.
         Dim CmdArg As String
-        Dim tmp As String = String.Empty
+        Dim dataFile As String = String.Empty
 
         'When user double clicks on a .MNBA file, windows will 
         'start LANDADOR and pass a command line argument  that is the .MNBA file path.
@@ -16,15 +16,15 @@ Public Class frmMain
             ' The switch is matched without regard to case, and the last matching argument wins.
             ' /DATA=C:\farm.mnba gives C:\farm.mnba, everything after the 6-character prefix.
             If CmdArg.ToLower.StartsWith("/data=") Then
-                tmp = CmdArg.Substring(6, CmdArg.Length - 6)
+                dataFile = CmdArg.Substring(6, CmdArg.Length - 6)
             End If
         Next
 
         'if the file name is valid, save it.
-        If String.IsNullOrEmpty(tmp) = False Then
+        If String.IsNullOrEmpty(dataFile) = False Then
             ' Only a path that exists is kept. Otherwise _datapath stays Nothing.
-            If IO.File.Exists(tmp) Then
-                _datapath = tmp
+            If IO.File.Exists(dataFile) Then
+                _datapath = dataFile
             End If
         End If
 
