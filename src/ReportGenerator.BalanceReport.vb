@@ -24,6 +24,8 @@ Partial Public Module ReportGenerator
         ' Variables for calculations
         Dim AnimalImportsN, AnimalImportsP, AnimalImportsK As Single
         Dim AnimalExportsN, AnimalExportsP, AnimalExportsK As Single
+        Dim MiscImportsN, MiscImportsP, MiscImportsK As Single
+        Dim ManureExportsN, ManureExportsP, ManureExportsK As Single
         Dim FeedPurchasesN, FeedPurchasesP, FeedPurchasesK As Single
         Dim FeedPurchasesDM, ForagePurchasedDM As Single
         Dim FertPurchasesN, FertPurchasesP, FertPurchasesK As Single
@@ -474,43 +476,43 @@ Partial Public Module ReportGenerator
         With ds.Tables("PurchasedBedding&OtherImports")
             If .Rows.Count > 0 Then
                 ' init variables for bedding and other purchases
-                AnimalImportsN = 0.0F
-                AnimalImportsP = 0.0F
-                AnimalImportsK = 0.0F
+                MiscImportsN = 0.0F
+                MiscImportsP = 0.0F
+                MiscImportsK = 0.0F
                 For Each dRow In .Rows
                     ' sum up bedding and other purchases
-                    AnimalImportsN += CSng(dRow("N"))
-                    AnimalImportsP += CSng(dRow("P"))
-                    AnimalImportsK += CSng(dRow("K"))
+                    MiscImportsN += CSng(dRow("N"))
+                    MiscImportsP += CSng(dRow("P"))
+                    MiscImportsK += CSng(dRow("K"))
                 Next
 
-                rpt.Replace("_MISC_N1", AnimalImportsN.ToString("0.00"))
-                rpt.Replace("_MISC_P1", AnimalImportsP.ToString("0.00"))
-                rpt.Replace("_MISC_K1", AnimalImportsK.ToString("0.00"))
+                rpt.Replace("_MISC_N1", MiscImportsN.ToString("0.00"))
+                rpt.Replace("_MISC_P1", MiscImportsP.ToString("0.00"))
+                rpt.Replace("_MISC_K1", MiscImportsK.ToString("0.00"))
 
                 ' Do pounds per acre calcs for misc purchases
                 If ManureAcres > 0.0F Then
-                    rpt.Replace("_MISC_N2", (AnimalImportsN * tonsToLbs / ManureAcres).ToString("0"))
-                    rpt.Replace("_MISC_P2", (AnimalImportsP * tonsToLbs / ManureAcres).ToString("0"))
-                    rpt.Replace("_MISC_K2", (AnimalImportsK * tonsToLbs / ManureAcres).ToString("0"))
+                    rpt.Replace("_MISC_N2", (MiscImportsN * tonsToLbs / ManureAcres).ToString("0"))
+                    rpt.Replace("_MISC_P2", (MiscImportsP * tonsToLbs / ManureAcres).ToString("0"))
+                    rpt.Replace("_MISC_K2", (MiscImportsK * tonsToLbs / ManureAcres).ToString("0"))
                 Else
                     rpt.Replace("_MISC_N2", missingValue)
                     rpt.Replace("_MISC_P2", missingValue)
                     rpt.Replace("_MISC_K2", missingValue)
                 End If
                 If CropAcres > 0.0F Then
-                    rpt.Replace("_MISC_N3", (AnimalImportsN * tonsToLbs / CropAcres).ToString("0"))
-                    rpt.Replace("_MISC_P3", (AnimalImportsP * tonsToLbs / CropAcres).ToString("0"))
-                    rpt.Replace("_MISC_K3", (AnimalImportsK * tonsToLbs / CropAcres).ToString("0"))
+                    rpt.Replace("_MISC_N3", (MiscImportsN * tonsToLbs / CropAcres).ToString("0"))
+                    rpt.Replace("_MISC_P3", (MiscImportsP * tonsToLbs / CropAcres).ToString("0"))
+                    rpt.Replace("_MISC_K3", (MiscImportsK * tonsToLbs / CropAcres).ToString("0"))
                 Else
                     rpt.Replace("_MISC_N3", missingValue)
                     rpt.Replace("_MISC_P3", missingValue)
                     rpt.Replace("_MISC_K3", missingValue)
                 End If
 
-                TotalImportsN += AnimalImportsN
-                TotalImportsP += AnimalImportsP
-                TotalImportsK += AnimalImportsK
+                TotalImportsN += MiscImportsN
+                TotalImportsP += MiscImportsP
+                TotalImportsK += MiscImportsK
             Else
                 rpt.Replace("_MISC_N1", missingValue)
                 rpt.Replace("_MISC_P1", missingValue)
@@ -756,43 +758,43 @@ Partial Public Module ReportGenerator
         With ds.Tables("Manure&OtherExports")
             If .Rows.Count > 0 Then
                 ' init variables for manure and other exports
-                AnimalExportsN = 0.0F
-                AnimalExportsP = 0.0F
-                AnimalExportsK = 0.0F
+                ManureExportsN = 0.0F
+                ManureExportsP = 0.0F
+                ManureExportsK = 0.0F
                 For Each dRow In .Rows
                     ' sum up manure and other
-                    AnimalExportsN += CSng(dRow("N"))
-                    AnimalExportsP += CSng(dRow("P"))
-                    AnimalExportsK += CSng(dRow("K"))
+                    ManureExportsN += CSng(dRow("N"))
+                    ManureExportsP += CSng(dRow("P"))
+                    ManureExportsK += CSng(dRow("K"))
                 Next
 
-                rpt.Replace("_ME_N1", AnimalExportsN.ToString("0.00"))
-                rpt.Replace("_ME_P1", AnimalExportsP.ToString("0.00"))
-                rpt.Replace("_ME_K1", AnimalExportsK.ToString("0.00"))
+                rpt.Replace("_ME_N1", ManureExportsN.ToString("0.00"))
+                rpt.Replace("_ME_P1", ManureExportsP.ToString("0.00"))
+                rpt.Replace("_ME_K1", ManureExportsK.ToString("0.00"))
 
                 ' Do pounds per acre calcs for other exports
                 If ManureAcres > 0.0F Then
-                    rpt.Replace("_ME_N2", (AnimalExportsN * tonsToLbs / ManureAcres).ToString("0"))
-                    rpt.Replace("_ME_P2", (AnimalExportsP * tonsToLbs / ManureAcres).ToString("0"))
-                    rpt.Replace("_ME_K2", (AnimalExportsK * tonsToLbs / ManureAcres).ToString("0"))
+                    rpt.Replace("_ME_N2", (ManureExportsN * tonsToLbs / ManureAcres).ToString("0"))
+                    rpt.Replace("_ME_P2", (ManureExportsP * tonsToLbs / ManureAcres).ToString("0"))
+                    rpt.Replace("_ME_K2", (ManureExportsK * tonsToLbs / ManureAcres).ToString("0"))
                 Else
                     rpt.Replace("_ME_N2", missingValue)
                     rpt.Replace("_ME_P2", missingValue)
                     rpt.Replace("_ME_K2", missingValue)
                 End If
                 If CropAcres > 0.0F Then
-                    rpt.Replace("_ME_N3", (AnimalExportsN * tonsToLbs / CropAcres).ToString("0"))
-                    rpt.Replace("_ME_P3", (AnimalExportsP * tonsToLbs / CropAcres).ToString("0"))
-                    rpt.Replace("_ME_K3", (AnimalExportsK * tonsToLbs / CropAcres).ToString("0"))
+                    rpt.Replace("_ME_N3", (ManureExportsN * tonsToLbs / CropAcres).ToString("0"))
+                    rpt.Replace("_ME_P3", (ManureExportsP * tonsToLbs / CropAcres).ToString("0"))
+                    rpt.Replace("_ME_K3", (ManureExportsK * tonsToLbs / CropAcres).ToString("0"))
                 Else
                     rpt.Replace("_ME_N3", missingValue)
                     rpt.Replace("_ME_P3", missingValue)
                     rpt.Replace("_ME_K3", missingValue)
                 End If
 
-                TotalExportsN += AnimalExportsN
-                TotalExportsP += AnimalExportsP
-                TotalExportsK += AnimalExportsK
+                TotalExportsN += ManureExportsN
+                TotalExportsP += ManureExportsP
+                TotalExportsK += ManureExportsK
             Else
                 rpt.Replace("_ME_N1", missingValue)
                 rpt.Replace("_ME_P1", missingValue)
