@@ -1042,7 +1042,8 @@ Public Class DataForm
         e.Cancel = True
     End Sub
 
-    Private Sub dgv_DefaultValuesNeeded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles dgv.DefaultValuesNeeded
+    ' Mono's grid raises no DefaultValuesNeeded; it raises UserAddedRow as the new row is entered.
+    Private Sub dgv_DefaultValuesNeeded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles dgv.DefaultValuesNeeded, dgv.UserAddedRow
         Dim col As FormColumnInfo
 
         For idx As Integer = 0 To dgv.ColumnCount - 1

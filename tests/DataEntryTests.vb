@@ -93,6 +93,25 @@ Public Class DataEntryTests
     End Sub
 
     <Fact>
+    Public Sub ATypedRowGetsTheInitialValuesOfTheCellsLeftAlone()
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            panel.btnFertilizerPurchases.PerformClick()
+            Dim fertilizer = OpenForm(Of DataForm)("Fertilizer Purchases")
+            TypeInto(fertilizer.dgv, 0, 0, "Ammonium sulfate")
+            TypeInto(fertilizer.dgv, 1, 0, "2")
+            TypeInto(fertilizer.dgv, 2, 0, "21")
+            fertilizer.ToolStripButtonHome.PerformClick()
+            Application.DoEvents()
+
+            Dim row = panel._DataSet.Tables("FertilizerPurchases").Rows(0)
+            Assert.Equal("0.0", row("% P2O5"))
+            Assert.Equal("0.0", row("% K2O"))
+            Assert.Equal("0.4200", row("N"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EnteringDryDisablesTheDryMatterCellAndAsFedLeavesItOpen()
         Using panel = NewPanel()
             Dim crops = panel._DataSet.Tables("FarmCropProduction")
