@@ -320,10 +320,10 @@ Partial Public Module ReportGenerator
             Dim pos, weight As Integer
             For Each animal As DataRow In ds.Tables("AnimalImports").Rows
                 rawRows.Append(tmlFile)
-                ' Type holds the combo position, so it must be a key in the list read from the
-                ' XML, or the lookup below throws KeyNotFoundException.
-                pos = CInt(animal("Type"))
-                rawRows.Replace("_Type_", animalImports(pos))
+                ' Type holds the combo position; an empty type, or a position not in the list
+                ' read from the XML, shows no name.
+                pos = If(IsDBNull(animal("Type")), -1, CInt(animal("Type")))
+                rawRows.Replace("_Type_", If(animalImports.ContainsKey(pos), animalImports(pos), ""))
                 rawRows.Replace("_Description_", animal("Description").ToString)
                 rawRows.Replace("_Number_", animal("Number").ToString)
                 ' CInt rounds half to even, so 1250.5 becomes 1250 before "#,##0" formats it.
@@ -407,8 +407,8 @@ Partial Public Module ReportGenerator
             Dim pos, weight As Integer
             For Each animal As DataRow In ds.Tables("AnimalExports").Rows
                 rawRows.Append(tmlFile)
-                pos = CInt(animal("Type"))
-                rawRows.Replace("_Type_", animalExports(pos))
+                pos = If(IsDBNull(animal("Type")), -1, CInt(animal("Type")))
+                rawRows.Replace("_Type_", If(animalExports.ContainsKey(pos), animalExports(pos), ""))
                 rawRows.Replace("_Description_", animal("Description").ToString)
                 rawRows.Replace("_Number_", animal("Number").ToString)
                 weight = CInt(animal("Weight/hd (lbs)"))

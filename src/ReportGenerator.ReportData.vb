@@ -423,7 +423,7 @@ Partial Public Module ReportGenerator
                 If r.Item("Feed Type").ToString.ToLower = "forage" Then totforDM += w
                 'copy data
                 Dim _NPK As New NPK
-                _NPK.Name = CStr(r.Item("Item")).Trim
+                _NPK.Name = r.Item("Item").ToString.Trim
                 _NPK.N = tN
                 _NPK.P = tP
                 _NPK.K = tK
@@ -488,7 +488,7 @@ Partial Public Module ReportGenerator
 
                 'copy data
                 Dim _NPK As New NPK
-                _NPK.Name = CStr(r.Item("Item")).Trim
+                _NPK.Name = r.Item("Item").ToString.Trim
                 _NPK.N = tN
                 _NPK.P = tP
                 _NPK.K = tK
@@ -555,7 +555,7 @@ Partial Public Module ReportGenerator
 
             For Each r As DataRow In ds.Tables("AnimalImports").Rows
                 'lookup animal data in AnimalsNPK.xml
-                Dim am As NPK = LookupAnimalNPK(AnimalList, dvAnimalsDescs, CInt(r.Item(0)), CSng(r.Item(3)))
+                Dim am As NPK = LookupAnimalNPK(AnimalList, dvAnimalsDescs, If(IsDBNull(r.Item(0)), -1, CInt(r.Item(0))), CSng(r.Item(3)))
 
                 'get current row NPK values, converted from percentage reported in AnimalNPK file
                 tN = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.N / 100) / tonsToLbs
@@ -567,7 +567,7 @@ Partial Public Module ReportGenerator
                 totAnimalImportK += tK
                 'copy data
                 Dim _NPK As New NPK
-                _NPK.Name = CStr(r.Item("Description")).Trim
+                _NPK.Name = r.Item("Description").ToString.Trim
                 _NPK.N = tN
                 _NPK.P = tP
                 _NPK.K = tK
@@ -632,7 +632,7 @@ Partial Public Module ReportGenerator
 
                 'copy data
                 Dim _NPK As New NPK
-                _NPK.Name = CStr(r.Item("Item")).Trim
+                _NPK.Name = r.Item("Item").ToString.Trim
                 _NPK.N = tN
                 _NPK.P = tP
                 _NPK.K = tK
@@ -817,7 +817,7 @@ Partial Public Module ReportGenerator
 
             For Each r As DataRow In ds.Tables("AnimalExports").Rows
                 'lookup animal data in AnimalsNPK.xml
-                Dim am As NPK = LookupAnimalNPK(AnimalList, dvAnimalsDescs, CInt(r.Item(0)), CSng(r.Item(3)))
+                Dim am As NPK = LookupAnimalNPK(AnimalList, dvAnimalsDescs, If(IsDBNull(r.Item(0)), -1, CInt(r.Item(0))), CSng(r.Item(3)))
 
                 tN = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.N / 100) / tonsToLbs
                 tP = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.P / 100) / tonsToLbs
@@ -907,7 +907,7 @@ Partial Public Module ReportGenerator
                 If r.Item("Feed Type").ToString.ToLower = "forage" Then totalCropDMForageTons += t
                 'copy data
                 Dim _NPK As New NPK
-                _NPK.Name = CStr(r.Item("Item")).Trim
+                _NPK.Name = r.Item("Item").ToString.Trim
                 _NPK.N = tN
                 _NPK.P = tP
                 _NPK.K = tK
@@ -986,7 +986,7 @@ Partial Public Module ReportGenerator
                 totMiscExportK += tK
                 'copy data
                 Dim _NPK As New NPK
-                _NPK.Name = CStr(r.Item("Item")).Trim
+                _NPK.Name = r.Item("Item").ToString.Trim
                 _NPK.N = tN
                 _NPK.P = tP
                 _NPK.K = tK

@@ -61,6 +61,23 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub RowsKeptWithoutTheirTypeOrNameStillGiveTheReportsAndATypelessAnimalAddsNothing()
+        Dim dataFile As String = TempDataFile("typeless.mnba")
+        Using panel = NewPanel()
+            FillSampleFarm(panel._DataSet)
+            AddRow(panel._DataSet.Tables("AnimalImports"), Nothing, Nothing, "5", "200")
+            AddRow(panel._DataSet.Tables("AnimalExports"), Nothing, Nothing, "5", "200")
+            AddRow(panel._DataSet.Tables("FertilizerPurchases"), Nothing, "0", "0", "0", "0", "0", "0", "0")
+            panel.SaveDataFile(dataFile)
+            Using reports = panel.MakeReports()
+                Assert.NotNull(reports)
+            End Using
+        End Using
+        ' 10 heifers x 1000 lbs x 2.5 % / 2000 = 0.125 t; five calves of 200 lbs would add 0.0135 t.
+        Assert.Contains("<tr><td>Animal imports</td><td>0.13</td>", Report(dataFile, "_BR.htm"))
+    End Sub
+
+    <Fact>
     Public Sub AMilkRowWithoutProteinStillGivesTheReports()
         Dim dataFile As String = TempDataFile("noprotein.mnba")
         Using main As frmMain = ShowMain()
