@@ -422,7 +422,7 @@ Partial Public Module ReportGenerator
                 animalDV = New DataView(animalDS.Tables(0))
 
                 For Each dRow In .Rows
-                    aniportNPK = LookupAnimalNPK(animalDV, AnimalCodes, If(IsDBNull(dRow.Item(0)), -1, dRow.Item(0)), dRow.Item(3))
+                    aniportNPK = LookupAnimalNPK(animalDV, AnimalCodes, dRow.Item(0), dRow.Item(3))
 
                     ' Animal rows are read by position. Columns 0 and 3 go to LookupAnimalNPK, and
                     ' the product of columns 2 and 3 is scaled by the returned percentage.
@@ -643,7 +643,7 @@ Partial Public Module ReportGenerator
                 animalDV = New DataView(animalDS.Tables(0))
 
                 For Each dRow In .Rows
-                    aniexNPK = LookupAnimalNPK(animalDV, AnimalCodes, If(IsDBNull(dRow.Item(0)), -1, dRow.Item(0)), dRow.Item(3))
+                    aniexNPK = LookupAnimalNPK(animalDV, AnimalCodes, dRow.Item(0), dRow.Item(3))
 
                     AnimalExportsN += (CSng(dRow.Item(2)) * CSng(dRow.Item(3)) * (aniexNPK.N / 100)) / tonsToLbs
                     AnimalExportsP += (CSng(dRow.Item(2)) * CSng(dRow.Item(3)) * (aniexNPK.P / 100)) / tonsToLbs

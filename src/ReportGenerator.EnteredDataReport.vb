@@ -57,15 +57,22 @@ Partial Public Module ReportGenerator
         Return animalTypes
     End Function
     ''' <summary>
+    ''' Returns the name at an animal Type cell's list position, or an empty name for an empty
+    ''' type or a position not in the list.
+    ''' </summary>
+    Private Function AnimalTypeName(ByVal animals As Dictionary(Of Integer, String), ByVal pos As Object) As String
+        If IsDBNull(pos) OrElse Not animals.ContainsKey(CInt(pos)) Then Return String.Empty
+        Return animals(CInt(pos))
+    End Function
+    ''' <summary>
     ''' Returns the N, P and K columns, read by position 3, 4 and 5, for an animal type at a given
     ''' weight.
     ''' </summary>
-    Private Function LookupAnimalNPK(ByVal dvanimals As DataView, ByVal animals As Dictionary(Of Integer, String), ByVal pos As Integer, ByVal weight As Single) As NPK
+    Private Function LookupAnimalNPK(ByVal dvanimals As DataView, ByVal animals As Dictionary(Of Integer, String), ByVal pos As Object, ByVal weight As Single) As NPK
         Dim NPK As New NPK
-        Dim name As String = String.Empty
-        ' A position missing from the list leaves the name empty, so only rows whose type is empty
-        ' can match.
-        If animals.ContainsKey(pos) Then name = animals(pos)
+        ' An empty type or a position missing from the list leaves the name empty, so only rows
+        ' whose type is empty can match.
+        Dim name As String = AnimalTypeName(animals, pos)
         ' Doubling apostrophes keeps a quote inside the name from ending the filter literal, so
         ' a'b becomes 'a''b'. The filter stays set on the caller's DataView after return.
         dvanimals.RowFilter = "type = '" & name.Replace("'", "''") & "'"
@@ -317,13 +324,12 @@ Partial Public Module ReportGenerator
             Dim animalImports As Dictionary(Of Integer, String)
             animalImports = GetAnimalsListFromXML("Import")
             rawRows = New StringBuilder
-            Dim pos, weight As Integer
+            Dim weight As Integer
             For Each animal As DataRow In ds.Tables("AnimalImports").Rows
                 rawRows.Append(tmlFile)
                 ' Type holds the combo position; an empty type, or a position not in the list
                 ' read from the XML, shows no name.
-                pos = If(IsDBNull(animal("Type")), -1, CInt(animal("Type")))
-                rawRows.Replace("_Type_", If(animalImports.ContainsKey(pos), animalImports(pos), ""))
+                rawRows.Replace("_Type_", AnimalTypeName(animalImports, animal("Type")))
                 rawRows.Replace("_Description_", animal("Description").ToString)
                 rawRows.Replace("_Number_", animal("Number").ToString)
                 ' CInt rounds half to even, so 1250.5 becomes 1250 before "#,##0" formats it.
@@ -404,11 +410,10 @@ Partial Public Module ReportGenerator
             Dim animalExports As Dictionary(Of Integer, String)
             animalExports = GetAnimalsListFromXML("Export")
             rawRows = New StringBuilder
-            Dim pos, weight As Integer
+            Dim weight As Integer
             For Each animal As DataRow In ds.Tables("AnimalExports").Rows
                 rawRows.Append(tmlFile)
-                pos = If(IsDBNull(animal("Type")), -1, CInt(animal("Type")))
-                rawRows.Replace("_Type_", If(animalExports.ContainsKey(pos), animalExports(pos), ""))
+                rawRows.Replace("_Type_", AnimalTypeName(animalExports, animal("Type")))
                 rawRows.Replace("_Description_", animal("Description").ToString)
                 rawRows.Replace("_Number_", animal("Number").ToString)
                 weight = CInt(animal("Weight/hd (lbs)"))

@@ -555,7 +555,7 @@ Partial Public Module ReportGenerator
 
             For Each r As DataRow In ds.Tables("AnimalImports").Rows
                 'lookup animal data in AnimalsNPK.xml
-                Dim am As NPK = LookupAnimalNPK(AnimalList, dvAnimalsDescs, If(IsDBNull(r.Item(0)), -1, CInt(r.Item(0))), CSng(r.Item(3)))
+                Dim am As NPK = LookupAnimalNPK(AnimalList, dvAnimalsDescs, r.Item(0), CSng(r.Item(3)))
 
                 'get current row NPK values, converted from percentage reported in AnimalNPK file
                 tN = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.N / 100) / tonsToLbs
@@ -817,7 +817,7 @@ Partial Public Module ReportGenerator
 
             For Each r As DataRow In ds.Tables("AnimalExports").Rows
                 'lookup animal data in AnimalsNPK.xml
-                Dim am As NPK = LookupAnimalNPK(AnimalList, dvAnimalsDescs, If(IsDBNull(r.Item(0)), -1, CInt(r.Item(0))), CSng(r.Item(3)))
+                Dim am As NPK = LookupAnimalNPK(AnimalList, dvAnimalsDescs, r.Item(0), CSng(r.Item(3)))
 
                 tN = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.N / 100) / tonsToLbs
                 tP = CSng(r.Item(2)) * CSng(r.Item(3)) * (am.P / 100) / tonsToLbs
