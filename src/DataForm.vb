@@ -23,6 +23,7 @@ Public Class DataForm
     Private _RowHeaderClick As Boolean = False
     Private _InCellValidating As Boolean = False
     Private _OverrideDeclined As Boolean = False
+    Private _MissingInput As String = Nothing   'message of a formula input found empty by ValidateData
     Private oldRowIndex As Integer = -1
     Private oldColIndex As Integer = -1
 
@@ -263,10 +264,13 @@ Public Class DataForm
     End Sub
 
     ' Mono's grid raises no RowValidating, where a row is checked and its formula columns are
-    ' computed as it is left: a changed grid is checked as the step is left, and a No to one of
-    ' its override questions keeps the step, with that cell current.
+    ' computed as it is left: a changed grid is checked as the step is left. A No to one of its
+    ' override questions keeps the step, with that cell current, and so does an empty formula
+    ' input, whose message is shown as RowValidating shows it.
     Private Function CheckBeforeLeaving() As Boolean
-        Return Not _IsDirty OrElse ValidateData(String.Empty) OrElse Not _OverrideDeclined
+        If Not _IsDirty OrElse ValidateData(String.Empty) Then Return True
+        If _MissingInput IsNot Nothing Then MsgBox(_MissingInput, MsgBoxStyle.Exclamation, "LANDADOR Formula Parser Error")
+        Return Not _OverrideDeclined AndAlso _MissingInput Is Nothing
     End Function
 
     Private Sub btnDeleteRow_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonDeleteRow.Click
@@ -822,12 +826,13 @@ Public Class DataForm
                         MsgBox(errstr, MsgBoxStyle.Exclamation, "LANDADOR Formula Parser Error")
                     Else
                         AddErrorMessage(errstr)
+                        _MissingInput = errstr
                     End If
 
                     ' _Redirected makes ValidateCell pass everything while focus jumps to the
                     ' missing input cell. Without it, that move would validate again and raise the
                     ' same error in a loop. It is reset on Shown, UserAddedRow, a list box
-                    ' double-click and each row in LoadDataOnForm.
+                    ' double-click and each row in LoadDataOnForm and ValidateData.
                     _Redirected = True
                     dgv.CurrentCell = dgv.Item(refColumn, RowIndex)
 
@@ -839,6 +844,7 @@ Public Class DataForm
                     MsgBox(errstr, MsgBoxStyle.Exclamation, "LANDADOR Formula Parser Error")
                 Else
                     AddErrorMessage(errstr)
+                    _MissingInput = errstr
                 End If
                 _Redirected = True
                 dgv.CurrentCell = dgv.Item(refColumn, RowIndex)
@@ -1349,6 +1355,7 @@ Public Class DataForm
 
         message = String.Empty
         _OverrideDeclined = False
+        _MissingInput = Nothing
 
         If dgv.Rows.Count = 0 Then
             Return True
@@ -1360,6 +1367,7 @@ Public Class DataForm
 
         For Each row In dgv.Rows
             If row.IsNewRow Then Continue For
+            _Redirected = False 'reset this to allow possible error due to validating events
             For Each cel As DataGridViewCell In row.Cells
                 ' Each cell is checked with its FormattedValue, and the loop does not stop at the
                 ' first failure, so all messages are gathered. The override questions in

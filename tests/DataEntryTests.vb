@@ -342,6 +342,31 @@ Public Class DataEntryTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptiedFormulaInputKeepsTheStepWithItsMessageAndTheFilledRowIsComputedOnLeaving()
+        Using main As frmMain = ShowMain()
+            Dim panel = main.frmControlPanel
+            panel.btnFertilizerPurchases.PerformClick()
+            Dim fertilizer = OpenForm(Of DataForm)("Fertilizer Purchases")
+            TypeInto(fertilizer.dgv, 0, 0, "Ammonium sulfate")
+            TypeInto(fertilizer.dgv, 1, 0, "2")
+            TypeInto(fertilizer.dgv, 2, 0, String.Empty)
+            Using shown As Timer = AnswerMessageBox("LANDADOR Formula Parser Error", DialogResult.OK)
+                fertilizer.ToolStripButtonHome.PerformClick()
+                Application.DoEvents()
+                Assert.False(shown.Enabled)
+            End Using
+            Assert.True(fertilizer.Visible)
+            Assert.Same(fertilizer.dgv(2, 0), fertilizer.dgv.CurrentCell)
+
+            TypeInto(fertilizer.dgv, 2, 0, "21")
+            fertilizer.ToolStripButtonHome.PerformClick()
+            Application.DoEvents()
+            Assert.False(fertilizer.Visible)
+            Assert.Equal("0.4200", panel._DataSet.Tables("FertilizerPurchases").Rows(0)("N"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AListRowCopiedAfterARowWithValuesStartsEmpty()
         Using main As frmMain = ShowMain()
             Dim panel = main.frmControlPanel

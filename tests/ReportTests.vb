@@ -87,6 +87,8 @@ Public Class ReportTests
             panel.btnMilkSold.PerformClick()
             Dim milk = OpenForm(Of DataForm)("Milk Sold")
             TypeInto(milk.dgv, 0, 0, "2400000")
+            ' Home shows the N formula's message and keeps the step; the save takes its row.
+            AnswerMessageBox("LANDADOR Formula Parser Error", DialogResult.OK)
             milk.ToolStripButtonHome.PerformClick()
             panel.SaveDataFile(dataFile)
             Using reports = panel.MakeReports()
