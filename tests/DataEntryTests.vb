@@ -92,14 +92,20 @@ Public Class DataEntryTests
         End Using
     End Sub
 
+    ' Fertilizer Purchases from the panel, with a new row's Item and Tons/yr typed.
+    Private Shared Function FertilizerWithAmmoniumSulfate(ByVal panel As frmControlPanel) As DataForm
+        panel.btnFertilizerPurchases.PerformClick()
+        Dim fertilizer = OpenForm(Of DataForm)("Fertilizer Purchases")
+        TypeInto(fertilizer.dgv, 0, 0, "Ammonium sulfate")
+        TypeInto(fertilizer.dgv, 1, 0, "2")
+        Return fertilizer
+    End Function
+
     <Fact>
     Public Sub ATypedRowGetsTheInitialValuesOfTheCellsLeftAlone()
         Using main As frmMain = ShowMain()
             Dim panel = main.frmControlPanel
-            panel.btnFertilizerPurchases.PerformClick()
-            Dim fertilizer = OpenForm(Of DataForm)("Fertilizer Purchases")
-            TypeInto(fertilizer.dgv, 0, 0, "Ammonium sulfate")
-            TypeInto(fertilizer.dgv, 1, 0, "2")
+            Dim fertilizer = FertilizerWithAmmoniumSulfate(panel)
             TypeInto(fertilizer.dgv, 2, 0, "21")
             fertilizer.ToolStripButtonHome.PerformClick()
             Application.DoEvents()
@@ -345,10 +351,7 @@ Public Class DataEntryTests
     Public Sub AnEmptiedFormulaInputKeepsTheStepWithItsMessageAndTheFilledRowIsComputedOnLeaving()
         Using main As frmMain = ShowMain()
             Dim panel = main.frmControlPanel
-            panel.btnFertilizerPurchases.PerformClick()
-            Dim fertilizer = OpenForm(Of DataForm)("Fertilizer Purchases")
-            TypeInto(fertilizer.dgv, 0, 0, "Ammonium sulfate")
-            TypeInto(fertilizer.dgv, 1, 0, "2")
+            Dim fertilizer = FertilizerWithAmmoniumSulfate(panel)
             TypeInto(fertilizer.dgv, 2, 0, String.Empty)
             Using shown As Timer = AnswerMessageBox("LANDADOR Formula Parser Error", DialogResult.OK)
                 fertilizer.ToolStripButtonHome.PerformClick()
